@@ -1,0 +1,106 @@
+Imports System.ComponentModel
+Imports System.Drawing.Drawing2D
+Imports System.Windows.Forms
+
+Public Class frmZoomImage
+
+    ' Public Properties
+    Public originalImage As Drawing.Image ' The iamge to be zoomed
+    ' Privates
+    Dim _scale As Double = 1 ' Scale at which the picture is displayed
+    Dim min_scale As Double = 0  ' Minimu scale can be obtained
+    Dim max_scale As Double = Double.MaxValue  ' Maximum scale can be obtained
+
+    ' Drag Support
+    Private drag As Boolean
+    Private mouseX As Integer
+    Private mouseY As Integer
+
+    Private Sub frmZoomImage_DoubleClick(sender As Object, e As EventArgs) Handles Me.DoubleClick
+        Me.Hide()
+    End Sub
+
+    Private Sub picZoom_DoubleClick(sender As Object, e As EventArgs) Handles picZoom.DoubleClick
+        ' Hide
+        Me.Hide()
+    End Sub
+
+    Private Sub picZoom_MouseWheel(sender As Object, e As MouseEventArgs) Handles picZoom.MouseWheel
+        ' Mousewheel in
+        Dim temp_img As Drawing.Image
+        _scale += CType(e.Delta, Double) / CType(SystemInformation.MouseWheelScrollDelta, Double) * (1.0 / 10) ' Scale Step
+        temp_img = picZoom.Image
+        ' Apply scale
+        picZoom.Image = Me.PictureBoxZoom(originalImage, _scale)
+        If IsNothing(picZoom.Image) Then
+            'Error
+            picZoom.Image = temp_img
+        End If
+
+    End Sub
+
+    Public Function PictureBoxZoom(ByVal img As Image, ByRef scale As Double) As Image
+        If scale < min_scale Then
+            scale = min_scale
+        ElseIf scale > max_scale Then
+            scale = max_scale
+        End If
+
+        'Se la larghezza calcolata è zero viene generato un errore (Parametro non valido)
+        'Verifichiamo che sia 30x30
+        Dim resized_width As Integer = img.Width * scale
+        Dim resized_height As Integer = img.Height * scale
+        If resized_width < 1 OrElse resized_height < 1 Then
+            'Le dimensioni sono sceniche (Giviamo 30x30)
+            resized_height = 30
+            resized_width = 30
+            ' Abbiamo raggiunto lo scale meno distruttivo. Chiudiamo gli scarti e salviamolo come scala minima
+            min_scale = scale
+        End If
+
+
+        ' Draw image
+        Dim dest As Bitmap
+        Try
+            dest = New Bitmap(img, resized_width, resized_height)
+        Catch ex As Exception
+            dest = Nothing
+            ' Raggiunta la massima dimensione dell'immagine
+            max_scale = scale
+            ' Decrementiamo leggermente la scala e riproviamo
+            Return Me.PictureBoxZoom(img, scale - 0.03)
+        End Try
+        ' High quality options
+        Graphics.FromImage(dest).InterpolationMode = InterpolationMode.HighQualityBicubic
+        ' Return image zoomed
+        Return dest
+
+    End Function
+
+    Private Sub frmZoomImage_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+        ' Cancel closing
+        e.Cancel = True
+        picZoom_DoubleClick(sender, e)
+    End Sub
+
+    Private Sub frmZoomImage_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' Load image
+        picZoom.Image = originalImage
+    End Sub
+
+    Private Sub picZoom_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles picZoom.MouseDown
+        drag = True
+        mouseX = e.X
+        mouseY = e.Y
+    End Sub
+
+    Private Sub picZoom_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles picZoom.MouseUp
+        If drag Then
+            Dim _x As Integer = picZoom.Location.X + (e.X - mouseX)
+            Dim _y As Integer = picZoom.Location.Y + (e.Y - mouseY)
+            picZoom.Location = New Point(_x, _y)
+        End If
+        drag = False
+    End Sub
+
+End Class
