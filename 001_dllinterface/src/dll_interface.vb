@@ -27,6 +27,14 @@ Public Module dll_interface
         MODULO = 5
         BUZZER = 6
     End Enum
+
+    ''' <summary>
+    ''' Scenario numbers the DLL reports for a print job. In SCENARIO_MODULATION the strips are
+    ''' modulated and sent.
+    ''' </summary>
+    Public Enum ScenarioType
+        SCENARIO_MODULATION = 2
+    End Enum
 #End Region
 #Region "SW_internal_structure"
     ''' <summary>

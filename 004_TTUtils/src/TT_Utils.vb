@@ -6,7 +6,7 @@ Imports System.Security.Cryptography
 Imports dll_interface.dll_interface
 
 Public Module tt_utils
-    Private Const connString As String = "Server=203.0.113.10;Database=TT_DB;Uid=example_user;Pwd=<password>;"
+    Private ReadOnly connString As String = If(Environment.GetEnvironmentVariable("TT_DB_CONNSTRING"), "Server=203.0.113.10;Database=TT_DB;Uid=example_user;Pwd=<password>;")
     ''' <summary>
     ''' One RIPEMD-160 instance serves every hash function below. Its digests fill the *_Hash
     ''' columns that the DB_Check functions match against.
@@ -410,7 +410,7 @@ Public Module tt_utils
             ' err is one structure reused for every row. A new list per row is needed because Add
             ' stores a copy of the structure, and that copy still shares the list reference.
             err.funzione = New List(Of String)
-            For Each val In col
+            For Each val As String In col
                 err.funzione.Add(val)
                 For j = 0 To src.Length - 1
                     If (val = src(j)) Then
@@ -3642,6 +3642,16 @@ Public Module tt_utils
         Public customParam As Boolean
         Public updateType As Integer
     End Structure
+
+    ''' <summary>
+    ''' The kind of an update package, kept in update_str.updateType.
+    ''' </summary>
+    Public Enum UPDATETYPE_TT
+        MB_MCB_CB_PAR = 0
+        MB_PAR = 1
+        MB_MCB_CB = 2
+        NO_UPDATE = 3
+    End Enum
 
     <Serializable()>
     Public Structure DB_config
