@@ -41,12 +41,12 @@ Public Class ErrorForm
         txtPrinterError.Text = HexPad(edb(ind).printer)
     End Sub
 
-    Private Sub txtPrinterError_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtPrinterError_TextChanged(sender As Object, e As EventArgs) Handles txtPrinterError.TextChanged
 
-        txtErrorDescription.Text = GetErrorText(txtPrinterError.Text).Replace(", ", vbNewLine)
+        txtErrorDescription.Text = FindError(txtPrinterError.Text).Replace(" -> ", vbNewLine)
     End Sub
 
-    Private Sub btnRead_Click(sender As Object, e As EventArgs)
+    Private Sub btnRead_Click(sender As Object, e As EventArgs) Handles btnRead.Click
         Dim size As UInt32
         InitErrorDatabase(edb)
         ReadDatabaseError(0, edb, size)
