@@ -7,6 +7,6 @@ dotnet build MiniFB_Suite.sln -nologo -v q -clp:ErrorsOnly
 export MONO_IOMAP=all
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 if [ -z "$DISPLAY" ]; then
-  exec xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll "$@"
+  exec xvfb-run -a mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow "$@"
 fi
-exec mono "$runner" tests/bin/Debug/net48/Tests.dll "$@"
+exec mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow "$@"

@@ -549,22 +549,23 @@ Public Module dll_interface
         offset = 0 'Start
         With param.printer
             ' Scrivi4Byte takes an Integer, so UInt32 fields such as status_printer or Cnt_prints
-            ' must be at most 2147483647 to convert. Negative values are written as 32-bit two's
-            ' complement.
+            ' must be at most 2147483647 to convert. Negative offsets are written as 32-bit two's
+            ' complement; DT, Errore_passo and Zsubth are folded to the 8 or 16 bits that
+            ' GetParameterFromFB reads back.
             Scrivi4Byte(Ptrdata, offset, .status_printer)
             Scrivi4Byte(Ptrdata, offset, .FWversion)
             Scrivi4Byte(Ptrdata, offset, .Parversion)
             Scrivi4Byte(Ptrdata, offset, .printer_number)
-            Scrivi4Byte(Ptrdata, offset, .DT(0))
-            Scrivi4Byte(Ptrdata, offset, .DT(1))
-            Scrivi4Byte(Ptrdata, offset, .DT(2))
-            Scrivi4Byte(Ptrdata, offset, .DT(3))
-            Scrivi4Byte(Ptrdata, offset, .Errore_passo)
-            Scrivi4Byte(Ptrdata, offset, .DT_def(0))
-            Scrivi4Byte(Ptrdata, offset, .DT_def(1))
-            Scrivi4Byte(Ptrdata, offset, .DT_def(2))
-            Scrivi4Byte(Ptrdata, offset, .DT_def(3))
-            Scrivi4Byte(Ptrdata, offset, .Errore_passo_def)
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.DT(0), &HFF&))
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.DT(1), &HFF&))
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.DT(2), &HFF&))
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.DT(3), &HFF&))
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.Errore_passo, &HFFFF&))
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.DT_def(0), &HFF&))
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.DT_def(1), &HFF&))
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.DT_def(2), &HFF&))
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.DT_def(3), &HFF&))
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.Errore_passo_def, &HFFFF&))
             Scrivi4Byte(Ptrdata, offset, .Customer)
             Scrivi4Byte(Ptrdata, offset, .N_Applications)
             ' Applications_list needs at least N_Applications entries. The rest of the 256 slots
@@ -586,7 +587,7 @@ Public Module dll_interface
             Scrivi4Byte(Ptrdata, offset, .Offset_x)
             Scrivi4Byte(Ptrdata, offset, .Offset_y)
             Scrivi4Byte(Ptrdata, offset, .Offset_z)
-            Scrivi4Byte(Ptrdata, offset, .Zsubth)
+            Scrivi4Byte(Ptrdata, offset, SignedToNum(.Zsubth, &HFFFF&))
             Scrivi4Byte(Ptrdata, offset, .Option1)
             Scrivi4Byte(Ptrdata, offset, .Option2)
             Scrivi4Byte(Ptrdata, offset, .Cnt_prints)

@@ -489,6 +489,9 @@ Public Class Form1
     End Sub
 
     Private Sub cmdUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUpdate.Click
+        ' The update pumps messages while it runs: the picture lets the mouse go first, so that the
+        ' clicks meant for the forms it opens reach them.
+        cmdUpdate.Capture = False
 
         ' Main-board firmware goes first. It is also flashed when the last read found the board
         ' not responding, even if no package has been compared.
@@ -701,6 +704,8 @@ Public Class Form1
         ManageUpdateLabel()
 
         UpdateToolStripMenuItem.Enabled = True
+        cmdUpdate.Visible = True
+        cmdUpdate.Enabled = True
         CheckUpdateType()
     End Sub
 
