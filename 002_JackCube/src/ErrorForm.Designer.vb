@@ -41,7 +41,7 @@ Partial Class ErrorForm
         Me.txtErrorDescription.Name = "txtErrorDescription"
         Me.txtErrorDescription.Size = New System.Drawing.Size(288, 294)
         Me.txtErrorDescription.TabIndex = 1063
-        Me.txtErrorDescription.Visible = False
+        Me.txtErrorDescription.Visible = True
         '
         'txtPrinterError
         '
@@ -113,7 +113,7 @@ Partial Class ErrorForm
         Me.btnRead.TabIndex = 1065
         Me.btnRead.Text = "Read last MiniFB error"
         Me.btnRead.UseVisualStyleBackColor = True
-        Me.btnRead.Visible = False
+        Me.btnRead.Visible = True
         '
         'txtLastError
         '
