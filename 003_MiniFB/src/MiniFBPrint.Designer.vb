@@ -189,7 +189,7 @@ Partial Class MiniFBPrint
         Me.cmdPrintImage1bit.TabIndex = 89
         Me.cmdPrintImage1bit.Text = "Print image (BMP 1 bit)"
         Me.cmdPrintImage1bit.UseVisualStyleBackColor = True
-        Me.cmdPrintImage1bit.Visible = False
+        Me.cmdPrintImage1bit.Visible = True
         '
         'cmdPrintImage
         '
@@ -225,8 +225,8 @@ Partial Class MiniFBPrint
         Me.Controls.Add(Me.cmdDeleteFile)
         Me.Controls.Add(Me.cmdAddFile)
         Me.Controls.Add(Me.chkListBoxFilePrn)
-        Me.Controls.Add(Me.LogoPictureBox)
         Me.Controls.Add(Me.cmdPrintImage1bit)
+        Me.Controls.Add(Me.LogoPictureBox)
         Me.Controls.Add(Me.cmdPrintImage)
         Me.Controls.Add(Me.picPreview)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog

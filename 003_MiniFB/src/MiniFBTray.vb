@@ -744,8 +744,8 @@ Public Module MiniFBTray
     ''' </summary>
     Private Sub nfiIcona_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles nfiIcona.MouseDoubleClick
         If FrmStatusActive Then
-            GUIStatus.Visible = False
-            GUIStatus.Close()
+            ' CloseFormSub stops the panel's worker before closing it, as a click on the panel does.
+            CType(GUIStatus, frmStatus).CloseFormSub()
             FrmStatusActive = False
         Else
             GUIStatus = New frmStatus
@@ -1616,6 +1616,10 @@ Public Module MiniFBTray
                 MsgBox("No autoprint folder selected")
                 Exit Sub
             End If
+            ' The watcher's print checks the heads, so the copy waits for the printer's first status.
+            Do Until Printer_on And Not read_param
+                Thread.Sleep(500)
+            Loop
             My.Computer.FileSystem.CopyFile(strFile, auto_folder & "\" & VB.Now().Millisecond & ".prn", True)
             reg_key.SetValue("CommandLineArgs", "")
             reg_key.Flush()
