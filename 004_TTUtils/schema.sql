@@ -216,6 +216,6 @@ CREATE TABLE Log (
   log_Date DATETIME,
   log_Action VARCHAR(255),
   log_Description TEXT,
-  log_MemoryDump INT,
-  log_Configuration INT
+  log_MemoryDump BIGINT UNSIGNED,
+  log_Configuration BIGINT UNSIGNED
 ) CHARSET=utf8mb4;
