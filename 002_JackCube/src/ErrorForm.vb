@@ -51,6 +51,8 @@ Public Class ErrorForm
         InitErrorDatabase(edb)
         ReadDatabaseError(0, edb, size)
         listError.Items.Clear()
+        ' As on showing the form: an empty log has no last entry to index.
+        If size = 0 Then listError.Items.Add("No error found") : Exit Sub
         For i = 0 To size - 1
             listError.Items.Add("S " & HexPad(edb(i).printer))
         Next
