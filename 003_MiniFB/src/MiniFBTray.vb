@@ -634,8 +634,11 @@ Public Module MiniFBTray
     ''' free, for the file to be unlocked, for the DLL worker to take the command, and for the print
     ''' to finish.
     ''' </summary>
+    Private ReadOnly autoPrintLock As New Object
     Private Sub logchange(ByVal source As Object, ByVal e As FileSystemEventArgs)
-
+        ' The watcher may raise the events of one copy on several threads at once: one at a time,
+        ' the checks below filter the repeats.
+        SyncLock autoPrintLock
         If (e.ChangeType = WatcherChangeTypes.Created) Or (e.ChangeType = WatcherChangeTypes.Changed) Then
             Dim newInfoReader As FileInfo = My.Computer.FileSystem.GetFileInfo(e.FullPath)
             ' An event is dropped when its file has the same last write time as the file printed
@@ -714,7 +717,7 @@ Public Module MiniFBTray
 
             End If
         End If
-
+        End SyncLock
     End Sub
 
     ''' <summary>
