@@ -439,16 +439,32 @@ short WriteDicToDisk(short H, const uint8_t *dic, short nrighe)
     return save(F_DIC, dic, (long)nrighe * DIC_ROW);
 }
 
-/* Cartridge log: 340 records of five words; the count is what WriteDatabaseToDisk was given. */
-short ReadDatabaseFromDisk(short H, uint8_t *db, uint32_t *addr_mem)
+/* A log and its count, as the two logs below keep them. */
+static short read_log(const char *file, const char *count_file, long size, uint8_t *db,
+                      uint32_t *addr_mem)
 {
     long long n;
     if (!present()) return R_NOPRN;
     if (!db) return R_ARG;
-    load(F_CART, db, CART_SIZE);
-    load_nums(F_CART_N, &n, 1);
+    load(file, db, size);
+    load_nums(count_file, &n, 1);
     OUT(addr_mem, (uint32_t)n);
     return R_OK;
+}
+
+static short erase_log(const char *file, const char *count_file)
+{
+    char p[4096];
+    if (!present()) return R_NOPRN;
+    spath(p, sizeof p, file); remove(p);
+    spath(p, sizeof p, count_file); remove(p);
+    return R_OK;
+}
+
+/* Cartridge log: 340 records of five words; the count is what WriteDatabaseToDisk was given. */
+short ReadDatabaseFromDisk(short H, uint8_t *db, uint32_t *addr_mem)
+{
+    return read_log(F_CART, F_CART_N, CART_SIZE, db, addr_mem);
 }
 
 short WriteDatabaseToDisk(short H, const uint8_t *db, short addr_mem)
@@ -461,32 +477,18 @@ short WriteDatabaseToDisk(short H, const uint8_t *db, short addr_mem)
 
 short EraseDatabaseFromDisk(short H)
 {
-    char p[4096];
-    if (!present()) return R_NOPRN;
-    spath(p, sizeof p, F_CART); remove(p);
-    spath(p, sizeof p, F_CART_N); remove(p);
-    return R_OK;
+    return erase_log(F_CART, F_CART_N);
 }
 
 /* Error log: 500 records of four words (printer code, motor X, Y, Z); count in its own file. */
 short ReadErrorDatabaseFromDisk(short H, uint8_t *db, uint32_t *addr_mem)
 {
-    long long n;
-    if (!present()) return R_NOPRN;
-    if (!db) return R_ARG;
-    load(F_ERR, db, ERR_SIZE);
-    load_nums(F_ERR_N, &n, 1);
-    OUT(addr_mem, (uint32_t)n);
-    return R_OK;
+    return read_log(F_ERR, F_ERR_N, ERR_SIZE, db, addr_mem);
 }
 
 short EraseErrorDatabaseFromDisk(short H)
 {
-    char p[4096];
-    if (!present()) return R_NOPRN;
-    spath(p, sizeof p, F_ERR); remove(p);
-    spath(p, sizeof p, F_ERR_N); remove(p);
-    return R_OK;
+    return erase_log(F_ERR, F_ERR_N);
 }
 
 /* How many of the logged records (the first errors_count, at most 500) carry a printer error,
