@@ -1,5 +1,4 @@
 Imports System.Collections.Concurrent
-Imports System.Collections.ObjectModel
 Imports System.Drawing
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
@@ -64,14 +63,6 @@ Public Class JackCubeTests
     Private Function Memory(name As String) As Byte()
         Return File.ReadAllBytes(Path.Combine(State, name))
     End Function
-
-    ''' <summary>The printer's error log: 500 records of four words (printer, motor X, Y, Z), and its count.</summary>
-    Private Sub PutErrors(count As Integer, ParamArray words() As UInt32)
-        Dim b(8000 - 1) As Byte
-        For i = 0 To words.Length - 1 : BitConverter.GetBytes(words(i)).CopyTo(b, i * 4) : Next
-        File.WriteAllBytes(Path.Combine(State, "errors.bin"), b)
-        File.WriteAllText(Path.Combine(State, "errors_count.txt"), count.ToString())
-    End Sub
 
     ''' <summary>A package on the Desktop: MB 02.26, parameters 02.16 (newer), MCB 100 (older), name, PNG logo, dictionary.</summary>
     Private Function Package(name As String, Optional j3 As String = "1.0.0.0") As String
@@ -156,37 +147,13 @@ Public Class JackCubeTests
     ''' given command line and the program's own version (in a test the runner is the entry assembly,
     ''' which My.Application would take both from), then Form1's default instance shown.</summary>
     Private Function Start(ParamArray args() As String) As Form1
-        Dim app As Object = Jack_Cube.My.MyProject.Application
-        SetField(app, New ReadOnlyCollection(Of String)(args))
-        SetField(app, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(Form1).Assembly))
+        AsStartedWith(Jack_Cube.My.MyProject.Application, GetType(Form1).Assembly, args)
         Started = Jack_Cube.My.MyProject.Forms.Form1
         Assert.False(Started.ChkAppRunning(), "a concurrent application runs: Form1_Load would end this process")
         Started.Show()
         Application.DoEvents()
         Return Started
     End Function
-
-    ''' <summary>Sets the one instance field of value's type, wherever it is declared.</summary>
-    Private Shared Sub SetField(target As Object, value As Object)
-        Dim fields = Function(t As Type) t.GetFields(Flags Or BindingFlags.DeclaredOnly).Where(Function(x) x.FieldType Is value.GetType())
-        Dim owner = target.GetType()
-        While Not fields(owner).Any() : owner = owner.BaseType : End While
-        fields(owner).Single().SetValue(target, value)
-    End Sub
-
-    ''' <summary>Calls a form's Private method (a click handler by Click), then pumps.</summary>
-    Private Shared Sub Run(target As Object, method As String, ParamArray args() As Object)
-        Try
-            target.GetType().GetMethod(method, Flags).Invoke(target, args)
-        Catch ex As TargetInvocationException
-            ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
-        End Try
-        Application.DoEvents()
-    End Sub
-
-    Private Shared Sub Click(target As Object, handler As String, Optional sender As Object = Nothing)
-        Run(target, handler, sender, EventArgs.Empty)
-    End Sub
 
     Private Function Said(start As String) As Boolean
         Return Messages.Any(Function(m) m.StartsWith(start))
@@ -271,7 +238,7 @@ Public Class JackCubeTests
 
     <Fact>
     Public Sub RecoveryFileHoldsTheDumpAndOpensAgain()
-        PutErrors(1, &HA02000E8UI)
+        PutErrorLog(State, 1, &HA02000E8UI)
         OnUi(Sub() Click(Start(), "SaveRecoveryConfigurationFileToolStripMenuItem_Click"))
         Dim tit = Directory.GetFiles(Desktop, "*.TiT").Single()
         Using zip As New Ionic.Zip.ZipFile(tit)
@@ -327,14 +294,14 @@ Public Class JackCubeTests
 
     <Fact>
     Public Sub ErrorFormListsAndDecodesTheErrorLog()
-        PutErrors(0)
+        PutErrorLog(State, 0)
         OnUi(Sub()
                  Dim f = Start()
                  Click(f, "ErrorDecodingToolStripMenuItem_Click")
                  Dim e = Jack_Cube.My.MyProject.Forms.ErrorForm
                  Assert.True(e.Visible) : Assert.Equal({"No error found"}, e.listError.Items.Cast(Of String)())
 
-                 PutErrors(2, &HA02000E8UI, 1, 0, 0, &HF0000000UI, 0, 2, 3)
+                 PutErrorLog(State, 2, &HA02000E8UI, 1, 0, 0, &HF0000000UI, 0, 2, 3)
                  Click(e, "btnRead_Click") ' "Read last MiniFB error"
                  Assert.Equal({"S A02000E8", "S F0000000"}, e.listError.Items.Cast(Of String)())
                  Assert.Equal("S F0000000", e.txtLastError.Text)

@@ -31,21 +31,6 @@ Public Class MiniFBTests
         Return Tray._resources.GetString(name)
     End Function
 
-    ''' <summary>Calls a (Private) method of MiniFBTray (target a Type) or of a form, then pumps.</summary>
-    Private Shared Sub Run(target As Object, name As String, ParamArray args() As Object)
-        Dim t = If(TryCast(target, Type), target.GetType())
-        Try
-            t.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static).Invoke(If(TypeOf target Is Type, Nothing, target), args)
-        Catch ex As TargetInvocationException
-            ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
-        End Try
-        Application.DoEvents()
-    End Sub
-
-    Private Shared Sub Click(form As Form, handler As String)
-        Run(form, handler, Nothing, EventArgs.Empty)
-    End Sub
-
     Private Shared Sub Menu(item As MenuItem)
         Run(GetType(Tray), "mnuMenuContestuale", item, EventArgs.Empty)
     End Sub
@@ -399,9 +384,7 @@ Public Class MiniFBFixture
                         Tray._resources = New Resources.ResourceManager("MiniFB.dic_en", GetType(Tray).Assembly)
                         If Tray.ChkAppRunning() Then Throw New InvalidOperationException("a concurrent application runs: main would end this process")
                         ' My.Application as the program has it: its command line and its own version.
-                        Dim app As Object = MiniFB.My.MyProject.Application
-                        SetField(app, New ObjectModel.ReadOnlyCollection(Of String)({CommandLineFile}))
-                        SetField(app, New Microsoft.VisualBasic.ApplicationServices.AssemblyInfo(GetType(Tray).Assembly))
+                        AsStartedWith(MiniFB.My.MyProject.Application, GetType(Tray).Assembly, CommandLineFile)
                         Tray.main()
                     Catch ex As Exception
                         MainError = ex
@@ -557,14 +540,4 @@ Public Class MiniFBFixture
         End While
     End Sub
 
-    ''' <summary>Sets the one instance field of value's type, wherever it is declared.</summary>
-    Private Shared Sub SetField(target As Object, value As Object)
-        Dim t = target.GetType()
-        While t IsNot Nothing
-            Dim f = t.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.DeclaredOnly).FirstOrDefault(Function(x) x.FieldType Is value.GetType())
-            If f IsNot Nothing Then f.SetValue(target, value) : Return
-            t = t.BaseType
-        End While
-        Throw New MissingFieldException(target.GetType().Name, value.GetType().Name)
-    End Sub
 End Class

@@ -55,15 +55,6 @@ Public Class PrinterTests
         Return BitConverter.ToUInt32(Memory("param.bin"), offset)
     End Function
 
-    ''' <summary>The printer's error log: records of four words (printer, motor X, Y, Z), and its count.</summary>
-    Private Sub PutErrorLog(count As Integer, ParamArray words() As UInt32)
-        Dim b(8000 - 1) As Byte
-        For i = 0 To words.Length - 1
-            BitConverter.GetBytes(words(i)).CopyTo(b, i * 4)
-        Next
-        File.WriteAllBytes(IO.Path.Combine(Dir, "errors.bin"), b)
-        File.WriteAllText(IO.Path.Combine(Dir, "errors_count.txt"), count.ToString())
-    End Sub
 #End Region
 
 #Region "Parameter block"
@@ -235,7 +226,7 @@ Public Class PrinterTests
 
     <Fact>
     Public Sub ErrorLogIsReadAndItsCountCapped()
-        PutErrorLog(2, &HA02000E8UI, 1, 0, 0, &HF0000000UI, 0, 2, 3)
+        PutErrorLog(Dir, 2, &HA02000E8UI, 1, 0, 0, &HF0000000UI, 0, 2, 3)
         Dim db() As database_error_str = Nothing
         InitErrorDatabase(db)
         Dim n As UShort
@@ -244,14 +235,14 @@ Public Class PrinterTests
         Assert.Equal(New database_error_str With {.printer = &HA02000E8UI, .motorX = 1}, db(0))
         Assert.Equal(New database_error_str With {.printer = &HF0000000UI, .motorY = 2, .motorZ = 3}, db(1))
 
-        PutErrorLog(600)
+        PutErrorLog(Dir, 600)
         Assert.Equal(1S, ReadDatabaseError(0, db, n))
         Assert.Equal(500US, n)
     End Sub
 
     <Fact>
     Public Sub ReadErrorCountsPrinterAndMotorErrors()
-        PutErrorLog(3, &HA02000E8UI, 1, 0, 0, &HF0000000UI, 0, 2, 0, 5, 3, 0, 0)
+        PutErrorLog(Dir, 3, &HA02000E8UI, 1, 0, 0, &HF0000000UI, 0, 2, 0, 5, 3, 0, 0)
         Dim printerN As UInt32
         Dim motorN(2) As UInt32
         Assert.Equal(1S, ReadError(0, printerN, motorN))
