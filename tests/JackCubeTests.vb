@@ -110,6 +110,8 @@ Public Class JackCubeTests
                                                                     n.txtPrintNumber.Text = "815"
                                                                     Click(n, "Button1_Click")
                                                                 End Sub))
+                            ElseIf GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic).IsInstanceOfType(f) Then
+                                f.BeginInvoke(New MethodInvoker(AddressOf f.Close)) ' a file dialog, cancelled
                             End If
                         Next
                     Catch ex As InvalidOperationException ' the list changed while it was read: look again
@@ -227,8 +229,13 @@ Public Class JackCubeTests
         Dim pkg = Package("Config A")
         OnUi(Sub()
                  Dim f = Start(pkg)
-                 Click(f, "ParametersToolStripMenuItem_Click")
+                 Dim mcb = f.UpdateInfo.strMCBPath
+                 File.Move(mcb, mcb & ".away")
+                 Click(f, "FwMCBToolStripMenuItem_Click")
+                 Assert.True(Said("Upload Firmware fail!"))
+                 Click(f, "ParametersToolStripMenuItem_Click") ' reports its own result, not the step's before
                  Assert.Equal("Parameters completed", f.lblProgress.Text)
+                 File.Move(mcb & ".away", mcb)
                  Click(f, "FwMCBToolStripMenuItem_Click")
                  Assert.Equal("Fw MCB completed", f.lblProgress.Text)
              End Sub)
@@ -284,6 +291,13 @@ Public Class JackCubeTests
                      Click(forms.OptionForm, "btnWrite_Click")
                      Assert.True(Said("Write complete"))
                      Assert.Equal("2.5", forms.OptionForm.txtOffsetX_FB.Text)
+
+                     Dim folder = Path.GetDirectoryName(f.UpdateInfo.strXMLPath)
+                     Click(forms.OptionForm, "btnSaveConf_Click") ' the new package's files, its save dialog cancelled
+                     Dim saved As New update_str
+                     ReadXML(Path.Combine(folder, "info.xml"), saved)
+                     Assert.Equal({"mcb.hex", "True"}, {saved.strMCBPath, CStr(saved.customParam)})
+                     Assert.True(File.Exists(f.UpdateInfo.strMCBPath) AndAlso Not f.UpdateInfo.customParam) ' the loaded package keeps its own
                  End Sub)
             Assert.Equal(2500S, Board().printer.Offset_x)
         Finally

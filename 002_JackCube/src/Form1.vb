@@ -345,7 +345,7 @@ Public Class Form1
         ' first, so SetParameterInFB does not overwrite counters, offsets or head data with
         ' package defaults.
         SaveImportantParameter()
-        SetParameterInFB(0, parameters)
+        esito = SetParameterInFB(0, parameters)
         ' Both erases compare the parameter version read from the board before this upload, not
         ' the version just written.
         If parametersMiniFB.printer.Parversion < &H30323132 Then EraseDatabaseFromDisk(0)
@@ -649,7 +649,7 @@ Public Class Form1
 
     Private Sub cmdPathPar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPathPar.Click
         OpenFileDialog1.Title = "Update File"
-        OpenFileDialog1.Filter = "Update file (*.tt)| *.tt"
+        OpenFileDialog1.Filter = "Update file (*.tt)| *.tt;*.TT"
         OpenFileDialog1.RestoreDirectory = True
         If OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             ReadTT(OpenFileDialog1.FileName)

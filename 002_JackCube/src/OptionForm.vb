@@ -188,7 +188,9 @@ Public Class OptionForm
         ReadFormValues()
         'take out the WorkingDirectory from .strXmlPath
         Dim destPath As String
-        With Form1.UpdateInfo
+        ' The new package's info is a copy: the loaded package keeps its full paths.
+        Dim info As update_str = Form1.UpdateInfo
+        With info
             ' destPath must be taken before strXMLPath is cut down to a file name below.
             destPath = Path.GetDirectoryName(.strXMLPath)
             'create zip file path with version information
@@ -199,9 +201,9 @@ Public Class OptionForm
             .customParam = True
         End With
         ' write new XML file with Form information (without saving in printer)
-        WriteXML(destPath & "\" & Path.GetFileName(Form1.UpdateInfo.strXMLPath), mod_param)
+        WriteXML(destPath & "\" & Path.GetFileName(info.strXMLPath), mod_param)
         'write new updateInfo, needed for Font information
-        WriteXML(destPath & "\info.xml", Form1.UpdateInfo)
+        WriteXML(destPath & "\info.xml", info)
         SaveFileDialog1.Title = "Save new update file"
         SaveFileDialog1.Filter = "Update file (*.TT)| *.TT"
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
