@@ -35,6 +35,15 @@ Public Class MiniFBTests
         Run(GetType(Tray), "mnuMenuContestuale", item, EventArgs.Empty)
     End Sub
 
+    ''' <summary>Sets a head's status in the printer's parameter block and waits for the poller to read it.</summary>
+    Private Shared Sub HeadStatus(head As Integer, status As UInt16)
+        Dim b As all_parameter
+        InitStructure(b) : Assert.Equal(1S, GetParameterFromFB(0, b))
+        b.CB.HP(head).HeadStatus = status
+        Assert.Equal(1S, SetParameterInFB(0, b))
+        MiniFBFixture.WaitFor(Function() Tray.Head(head).Status = status, pump:=True)
+    End Sub
+
     Private Shared Function Field(name As String) As Object
         Return GetType(Tray).GetField(name, BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
     End Function
@@ -88,9 +97,14 @@ Public Class MiniFBTests
                      F.WaitFor(Function() s.lblInfoPrinter.Text = R("PrnReady") AndAlso s.prbInkLevel_T4.Maximum = 1000000 AndAlso s.prbInkLevel_T4.Value = 1000000 - Tray.Head(3).Drops, pump:=True)
                      Assert.All({s.lblHeadStatus_T1, s.lblHeadStatus_T2, s.lblHeadStatus_T3, s.lblHeadStatus_T4}, Sub(l) Assert.Equal(Color.Green, l.BackColor))
                  Finally
-                     doubleClick() ' CloseFormSub stops the panel's worker, which fails once the form is gone
+                     Run(s, "frmStatus_MouseClick", Nothing, Nothing) ' CloseFormSub stops the panel's worker, which fails once the form is gone
                  End Try
                  Assert.True(s.IsDisposed)
+                 doubleClick() ' closed by a click on it, it opens again at the next double-click
+                 Dim again = DirectCast(Field("GUIStatus"), frmStatus)
+                 Assert.True(again IsNot s AndAlso again.Visible)
+                 doubleClick()
+                 Assert.True(again.IsDisposed)
              End Sub)
     End Sub
 
@@ -132,6 +146,12 @@ Public Class MiniFBTests
                  Assert.Equal({False, True, True}, Enumerable.Range(0, 3).Select(Function(i) p.chkListBoxFilePrn.GetItemChecked(i)))
                  Assert.Equal(n0 + 4, F.Prints())
 
+                 HeadStatus(3, 0) ' no black head: the run is refused and the buttons come back
+                 Click(p, "cmdMultiplePrn_Click")
+                 Assert.True(F.Said(R("Black") & " " & R("WarningHeadNotPresent")) AndAlso p.cmdMultiplePrn.Enabled)
+                 HeadStatus(3, &HF0)
+                 Assert.Equal(n0 + 4, F.Prints())
+
                  F.Answer(pic)
                  Click(p, "cmdPrintImage1bit_Click") ' posts the print and closes the form
                  Assert.True(p.IsDisposed AndAlso Not Tray.GUIPrint_open)
@@ -151,6 +171,14 @@ Public Class MiniFBTests
         F.WaitFor(Function() F.Prints() = n0 + 1 AndAlso Tray.scenario = Sc.PRN_IDLE)
         Thread.Sleep(2000)
         Assert.Equal(n0 + 1, F.Prints())
+        F.Ui(Sub()
+                 Tray.AutoPrintON() ' as Option, reopened, does on Yes
+                 Menu(Tray.mnuContAutoPrint) ' unticked: no file prints any more
+             End Sub)
+        Dim sent = Watch(Function() Tray.strPrintFile)
+        File.WriteAllBytes(Path.Combine(F.Auto, "late.prn"), Enumerable.Repeat(CByte(&HF), 500).ToArray())
+        Thread.Sleep(3000)
+        Assert.Empty(sent())
     End Sub
 
     <Fact>

@@ -138,13 +138,13 @@ Public Class MiniFBPrint
         If chkListBoxFilePrn.SelectedIndex > 0 Then
             pos = chkListBoxFilePrn.SelectedIndex - 1
             stto = chkListBoxFilePrn.GetItemCheckState(chkListBoxFilePrn.SelectedIndex)
-            ' A copy is inserted above, and the original is then removed from one further down.
-            ' For example, moving index 3 inserts at 2, the original shifts to 4, and 4 is
+            ' A copy is inserted above, and the original is then removed by its index, one further
+            ' down. For example, moving index 3 inserts at 2, the original shifts to 4, and 4 is
             ' removed. filesToPrn mirrors each step.
             chkListBoxFilePrn.Items.Insert(pos, chkListBoxFilePrn.SelectedItem)
             filesToPrn.Insert(pos, filesToPrn(pos + 1))
 
-            chkListBoxFilePrn.Items.RemoveAt(chkListBoxFilePrn.SelectedIndex)
+            chkListBoxFilePrn.Items.RemoveAt(pos + 2)
             filesToPrn.RemoveAt(pos + 2)
 
             chkListBoxFilePrn.SelectedIndex = pos
@@ -178,7 +178,7 @@ Public Class MiniFBPrint
         GestionePulsanti(False)
         For i As Integer = 0 To filesToPrn.Count - 1
             'tutti i file della lista o selezionati della checkedlist
-            If Not MiniFBTray.CheckAllowedPrint Then Exit Sub
+            If Not MiniFBTray.CheckAllowedPrint Then Exit For
             nome_prn = filesToPrn(i)
             ' Only checked entries print. Index i addresses both filesToPrn and the list.
             If chkListBoxFilePrn.GetItemCheckState(i) <> CheckState.Checked Then

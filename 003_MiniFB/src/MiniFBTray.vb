@@ -602,11 +602,13 @@ Public Module MiniFBTray
     End Sub
 
     ''' <summary>
-    ''' Creates a new watcher on each call. It watches only auto_folder itself, not subfolders, for
-    ''' .prn files, and its events arrive on thread-pool threads. One copy usually raises several
-    ''' Created and Changed events, and logchange filters the repeats.
+    ''' Creates a new watcher on each call, after stopping the one before. It watches only
+    ''' auto_folder itself, not subfolders, for .prn files, and its events arrive on thread-pool
+    ''' threads. One copy usually raises several Created and Changed events, and logchange filters
+    ''' the repeats.
     ''' </summary>
     Public Sub AutoPrintON()
+        If auto_print Then AutoPrintOFF()
         auto_print = True
         watchfolder = New FileSystemWatcher
         watchfolder.Path = auto_folder
@@ -749,9 +751,10 @@ Public Module MiniFBTray
         If FrmStatusActive Then
             ' CloseFormSub stops the panel's worker before closing it, as a click on the panel does.
             CType(GUIStatus, frmStatus).CloseFormSub()
-            FrmStatusActive = False
         Else
             GUIStatus = New frmStatus
+            ' However the panel closes (here or by a click on it), the next double-click opens it.
+            AddHandler GUIStatus.FormClosed, Sub() FrmStatusActive = False
             GUIStatus.Left = Screen.PrimaryScreen.Bounds.Width - GUIStatus.Width
             GUIStatus.Top = Screen.PrimaryScreen.Bounds.Height
             GUIStatus.Visible = True

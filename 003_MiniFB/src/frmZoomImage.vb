@@ -77,13 +77,14 @@ Public Class frmZoomImage
 
     End Function
 
-    Private Sub frmZoomImage_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
-        ' Cancel closing
+    Private Sub frmZoomImage_Closing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' Cancel closing by the user; the program's Exit closes it
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         e.Cancel = True
         picZoom_DoubleClick(sender, e)
     End Sub
 
-    Private Sub frmZoomImage_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmZoomImage_Load(sender As Object, e As EventArgs) Handles Me.Load, Me.VisibleChanged
         ' Load image
         picZoom.Image = originalImage
     End Sub
