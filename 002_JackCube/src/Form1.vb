@@ -387,16 +387,20 @@ Public Class Form1
 
         Proc = Process.GetProcesses
         For Each p As Process In Proc
-            ' Option Compare Text makes these name comparisons case-insensitive.
-            If p.ProcessName = "TestMiniFB" Or p.ProcessName = "MiniFB" Then
-                MsgBox("Please, close MiniFB application first", MsgBoxStyle.OkOnly, "Concurrent application detected")
-                Return True
-            End If
+            Try
+                ' Option Compare Text makes these name comparisons case-insensitive.
+                If p.ProcessName = "TestMiniFB" Or p.ProcessName = "MiniFB" Then
+                    MsgBox("Please, close MiniFB application first", MsgBoxStyle.OkOnly, "Concurrent application detected")
+                    Return True
+                End If
 
-            If p.ProcessName = "Configuratore 2.0" Then
-                MsgBox("Please, close Configuratore 2.0 first", MsgBoxStyle.OkOnly, "Concurrent application detected")
-                Return True
-            End If
+                If p.ProcessName = "Configuratore 2.0" Then
+                    MsgBox("Please, close Configuratore 2.0 first", MsgBoxStyle.OkOnly, "Concurrent application detected")
+                    Return True
+                End If
+            Catch ex As InvalidOperationException
+                ' A process whose name can no longer be read has ended since the list was taken.
+            End Try
         Next
 
         ' The current process is included in the count, so more than one means another copy is

@@ -196,15 +196,19 @@ Public Module MiniFBTray
     Public Function ChkAppRunning() As Boolean
         Dim procs() As Process = Process.GetProcesses
         For Each p As Process In procs
-            ' Two other named applications are checked first, by exact process name. Either one
-            ' stops startup before the single-instance test.
-            If p.ProcessName = "Jack Cube" Then
-                MsgBox("Please, close Jack Cube first", CType(vbInformation + vbSystemModal, MsgBoxStyle), "Concurrent application detected")
-                Return True
-            ElseIf p.ProcessName = "Configuratore 2.0" Then
-                MsgBox("Please, close Configuratore 2.0 first", CType(vbInformation + vbSystemModal, MsgBoxStyle), "Concurrent application detected")
-                Return True
-            End If
+            Try
+                ' Two other named applications are checked first, by exact process name. Either one
+                ' stops startup before the single-instance test.
+                If p.ProcessName = "Jack Cube" Then
+                    MsgBox("Please, close Jack Cube first", CType(vbInformation + vbSystemModal, MsgBoxStyle), "Concurrent application detected")
+                    Return True
+                ElseIf p.ProcessName = "Configuratore 2.0" Then
+                    MsgBox("Please, close Configuratore 2.0 first", CType(vbInformation + vbSystemModal, MsgBoxStyle), "Concurrent application detected")
+                    Return True
+                End If
+            Catch ex As InvalidOperationException
+                ' A process whose name can no longer be read has ended since the list was taken.
+            End Try
         Next
 
         ' The list includes this process, so a count above 1 means another process with the same
