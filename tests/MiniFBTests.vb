@@ -1,9 +1,7 @@
 Imports System.Collections.Concurrent
-Imports System.Drawing
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 Imports System.Threading
-Imports System.Windows.Forms
 Imports Microsoft.Win32
 Imports MiniFB
 Imports Xunit.Abstractions

@@ -1,6 +1,5 @@
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' What the test classes share: the programs' Private members called by reflection, My.Application
