@@ -348,6 +348,7 @@ Public Module dll_interface
         Try
             res = ReadInfoPrinterFromDisk(H, PtrData)
         Catch ex As Exception
+            Marshal.FreeHGlobal(PtrData)
             GetParameterFromFB = -1
             Exit Function
         End Try
@@ -528,10 +529,12 @@ Public Module dll_interface
                 End With
             End If
         Catch eX As Exception
-            ' An error while unpacking is only shown in a message box. The driver result is still
-            ' returned, so param can be partly updated even when the result is positive.
+            ' An error while unpacking is shown in a message box and returned as -1: param can be
+            ' partly updated.
             MsgBox(eX.Message)
+            res = -1
         End Try
+        Marshal.FreeHGlobal(PtrData)
         GetParameterFromFB = res
     End Function
 
@@ -716,9 +719,11 @@ Public Module dll_interface
         Try
             res = WriteInfoPrinterToDisk(H, Ptrdata)
         Catch ex As Exception
+            Marshal.FreeHGlobal(Ptrdata)
             SetParameterInFB = -1
             Exit Function
         End Try
+        Marshal.FreeHGlobal(Ptrdata)
         SetParameterInFB = res
     End Function
 
@@ -731,6 +736,7 @@ Public Module dll_interface
         Ptrdata = Marshal.AllocHGlobal(param.config.logo_raw.Length)
         Marshal.Copy(param.config.logo_raw, 0, Ptrdata, param.config.logo_raw.Length)
         FlashLogo = WriteLogoToDisk(H, Ptrdata, param.config.logo_raw.Length)
+        Marshal.FreeHGlobal(Ptrdata)
     End Function
 
     Public Function FlashDictionary(H As Short, n As Integer, ByRef param As all_parameter) As Integer
@@ -788,6 +794,7 @@ Public Module dll_interface
 
         ' The driver gets the row count, not the byte length.
         FlashDictionary = WriteDicToDisk(H, Ptrdata, CShort(param.config.dictionary(n).rows.Length))
+        Marshal.FreeHGlobal(Ptrdata)
     End Function
 
     Public Function ReadFPGAInfo(H As Short, ByRef para As dll_interface.all_parameter) As Short
@@ -820,13 +827,16 @@ Public Module dll_interface
                 ' after the second. Bytes 0..3 holding "4","3","2","1" give "12.34".
                 .fw_mb = Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_mb, 3)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_mb, 2)) & "." & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_mb, 1)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_mb, 0))
                 .fw_cb = Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_cb, 3)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_cb, 2)) & "." & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_cb, 1)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_cb, 0))
-                .fw_mcb = Marshal.ReadInt32(fw_mcb)
+                .fw_mcb = Marshal.ReadInt16(fw_mcb) And &HFFFF
                 .fw_par = Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_par, 3)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_par, 2)) & "." & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_par, 1)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_par, 0))
-                .printer_code = Marshal.ReadInt32(printer_code)
+                .printer_code = Marshal.ReadInt16(printer_code) And &HFFFF
                 .dna = Marshal.ReadInt64(dna)
             End If
 
         End With
+        For Each p In {fw_mb, fw_mcb, fw_cb, fw_par, dna, printer_code}
+            Marshal.FreeHGlobal(p)
+        Next
 
         ReadFPGAInfo = res
     End Function
@@ -845,6 +855,7 @@ Public Module dll_interface
         offset = 0 'start
         res = ReadDatabaseFromDisk(H, PtrData, PtrAddr)
         If res < 0 Then
+            Marshal.FreeHGlobal(PtrData) : Marshal.FreeHGlobal(PtrAddr)
             ReadDatabaseCartriage = res : Exit Function
         Else
             Dim offset_addr As Integer
@@ -862,6 +873,7 @@ Public Module dll_interface
                     .drops = Leggi4ByteUnsigned(PtrData, offset)
                 End With
             Next
+            Marshal.FreeHGlobal(PtrData) : Marshal.FreeHGlobal(PtrAddr)
             ReadDatabaseCartriage = res
         End If
         Exit Function
@@ -881,6 +893,7 @@ Public Module dll_interface
         offset = 0
         res = ReadErrorDatabaseFromDisk(H, PtrData, PtrAddr)
         If res < 0 Then
+            Marshal.FreeHGlobal(PtrData) : Marshal.FreeHGlobal(PtrAddr)
             ReadDatabaseError = res : Exit Function
         Else
             Dim offset_addr As Integer
@@ -896,6 +909,7 @@ Public Module dll_interface
                     .motorZ = Leggi4ByteUnsigned(PtrData, offset)
                 End With
             Next
+            Marshal.FreeHGlobal(PtrData) : Marshal.FreeHGlobal(PtrAddr)
             ReadDatabaseError = res
         End If
         Exit Function
@@ -916,6 +930,7 @@ Public Module dll_interface
         Dim offset As Integer = 0
         res = GetErrorNumber(H, printer, motorX, motorY, motorZ)
         If res < 0 Then
+            Marshal.FreeHGlobal(printer) : Marshal.FreeHGlobal(motorX) : Marshal.FreeHGlobal(motorY) : Marshal.FreeHGlobal(motorZ)
             ReadError = res : Exit Function
         Else
             printerN = Leggi4ByteUnsigned(printer, offset)
@@ -925,6 +940,7 @@ Public Module dll_interface
             motorN(1) = Leggi4ByteUnsigned(motorY, offset)
             offset = 0
             motorN(2) = Leggi4ByteUnsigned(motorZ, offset)
+            Marshal.FreeHGlobal(printer) : Marshal.FreeHGlobal(motorX) : Marshal.FreeHGlobal(motorY) : Marshal.FreeHGlobal(motorZ)
             ReadError = res
         End If
         Exit Function
@@ -952,6 +968,7 @@ Public Module dll_interface
 
         Next
         res = WriteDatabaseToDisk(H, PtrData, addr)
+        Marshal.FreeHGlobal(PtrData)
         WriteDatabaseCartriage = res
     End Function
 

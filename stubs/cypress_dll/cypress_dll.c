@@ -516,9 +516,9 @@ short GetErrorNumber(short H, uint32_t *printerN, uint32_t *motorXN, uint32_t *m
 
 /* Versions as ReadFPGAInfo decodes them: MB and PAR are the block's FWversion and Parversion
  * words, byte 0 first (0x30323236 reads "02.26"); CB is cb_version.txt's four characters packed
- * the same way; MCB (a number), DNA and the printer code are written whole. */
-short GetFPGAInfo(short H, uint8_t *MB, uint32_t *MCB, uint8_t *CB, uint8_t *PAR, uint64_t *DNA,
-                  uint32_t *PC)
+ * the same way; MCB (a number) and the printer code are written as 16-bit words, DNA whole. */
+short GetFPGAInfo(short H, uint8_t *MB, uint16_t *MCB, uint8_t *CB, uint8_t *PAR, uint64_t *DNA,
+                  uint16_t *PC)
 {
     uint8_t prm[PARAM_SIZE];
     char txt[32];
@@ -537,7 +537,7 @@ short GetFPGAInfo(short H, uint8_t *MB, uint32_t *MCB, uint8_t *CB, uint8_t *PAR
     if (PAR) put32(PAR, 0, get32(prm, P_PARVERSION));
     if (k) cb <<= 8 * (4 - k);          /* fewer than four characters: the first ones lead */
     if (CB) put32(CB, 0, cb);
-    OUT(MCB, (uint32_t)mcb);
+    OUT(MCB, (uint16_t)mcb);
     OUT(DNA, (uint64_t)dna);
     OUT(PC, get32(prm, P_PRINTER_CODE));
     if (!fpga_loaded() || get32(prm, P_FWVERSION) == 0) return R_NOFW;
