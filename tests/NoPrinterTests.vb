@@ -27,6 +27,20 @@ Public Class NoPrinterTests
         Assert.Equal("Capping Mode -> Enter Capping -> Waiting Motor Movement -> Motor movement timed out", FindError("A02000E8"))
         Assert.Equal("Error code must be 8 characters long", FindError("A02"))
         Assert.StartsWith("Service Request: ", FindError("F0000000"))
+        ' A last digit of 1 to A is a motor error, C or D a carriage board one.
+        Assert.Equal("In Printing -> Absolute Movement -> no ACK received. Communication Error", FindError("80000021"))
+        Assert.Equal("Change Head Mode -> Changing Heads -> Waiting Motor Movement -> Motor movement timed out", FindError("B20000E8"))
+        Assert.Equal("Change Head Mode -> Changing Heads -> Resetting Mico8 -> SPI TX/RX Error. Communication error.", FindError("B200003C"))
+    End Sub
+
+    <Fact>
+    Public Sub CompareParameterLooksAtEveryField()
+        Dim a As New all_parameter, b As New all_parameter
+        InitStructure(a)
+        InitStructure(b)
+        Assert.True(compareParameter(a, b))
+        b.CB.purge_drops(3) = 40
+        Assert.False(compareParameter(a, b))
     End Sub
 
     <Fact>

@@ -282,11 +282,14 @@ Public Module tt_utils
 
 #Region "Compare Parameter"
     ''' <summary>
-    ''' Parameters count as equal when their GetHashCode values match; no field is compared
-    ''' directly.
+    ''' Parameters count as equal when they serialize to the same XML, so every field and array
+    ''' element is compared by its value.
     ''' </summary>
     Public Function compareParameter(ByVal paramA As Object, ByVal paramB As Object) As Boolean
-        If paramA.GetHashCode = paramB.GetHashCode Then
+        Dim xmlA As New IO.StringWriter, xmlB As New IO.StringWriter
+        Call New XmlSerializer(paramA.GetType).Serialize(xmlA, paramA)
+        Call New XmlSerializer(paramB.GetType).Serialize(xmlB, paramB)
+        If xmlA.ToString = xmlB.ToString Then
             Return True
         End If
 
@@ -511,13 +514,13 @@ Public Module tt_utils
     End Function
 
     ''' <summary>
-    ''' Returns True only when the last character sorts after "A", which for a hex digit means B to
-    ''' F. Digits 0–9 and "A" itself give False.
+    ''' Returns True when the last character sorts up to "A", which for a hex digit means 0 to A,
+    ''' the motor communication and wait results. B to F give False.
     ''' </summary>
     Private Function IsMotor(ByVal code As String) As Boolean
         Dim v() As Char = code.ToCharArray
 
-        Return (Asc(v(7).ToString) > Asc("A"))
+        Return (Asc(v(7).ToString) <= Asc("A"))
     End Function
 
 
