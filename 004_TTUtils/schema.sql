@@ -7,8 +7,7 @@
 -- them outside the BMP or U+0000, so utf8mb4 with a binary, no-pad collation (an exact match).
 -- app_Color is TINYINT, not BOOLEAN: the connector returns TINYINT(1) as Boolean and
 -- CInt(True) is -1, which no app_type matches.
--- cstm_LogoRaw is bound as bytes and read back as text, then turned back into bytes with
--- Encoding.Unicode, so it is stored as UTF-16LE text.
+-- cstm_LogoRaw holds the raw logo bytes, bound and read back as bytes.
 
 CREATE TABLE Application (
   app_PK INT AUTO_INCREMENT PRIMARY KEY,
@@ -133,7 +132,7 @@ CREATE TABLE CarriageBoard (
 CREATE TABLE Custom (
   cstm_PK INT AUTO_INCREMENT PRIMARY KEY,
   cstm_Logo MEDIUMTEXT CHARSET utf8mb4,
-  cstm_LogoRaw MEDIUMTEXT CHARSET utf16le,
+  cstm_LogoRaw MEDIUMBLOB,
   cstm_Hash VARCHAR(20) COLLATE utf8mb4_nopad_bin
 );
 

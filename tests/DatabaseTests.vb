@@ -68,7 +68,7 @@ Public Class DatabaseTests
         p.config.name = name
         p.config.description = "made by " & name
         p.config.logo = "logo.bmp"
-        p.config.logo_raw = Text.Encoding.Unicode.GetBytes("LOGO")
+        p.config.logo_raw = New Byte() {66, 77, 0, 216, 7}
         p.printer.FWversion = 226
         p.printer.DT(3) = -40
         p.Delta_z_step = 99

@@ -2839,13 +2839,10 @@ Public Module tt_utils
                     executeSQL(k_cmd, result, k_dt)
 
                     If (k_dt.Rows.Count = 1) Then                                   'trovata custom board
-                        Dim str As String
                         With param.config
                             .logo = k_dt.Rows(0).Item(1)
-                            str = k_dt.Rows(0).Item(2)
-                            ' logo_raw is rebuilt from the column text with UTF-16
-                            ' (Encoding.Unicode), at two bytes per character.
-                            .logo_raw = System.Text.Encoding.Unicode.GetBytes(str)
+                            ' logo_raw comes back as the bytes DB_InsertCustom stored.
+                            .logo_raw = k_dt.Rows(0).Item(2)
                         End With
 
                     End If
