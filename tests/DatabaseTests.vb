@@ -273,6 +273,26 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub BatchSnapshotsGoToTheirOwnHeadsWhenAnotherClientLogsOneMeanwhile()
+        Codings()
+        LogRFIDchip(Chip(1))
+        Using other As New MySql.Data.MySqlClient.MySqlConnection(ConnString)
+            other.Open()
+            ' The other client locks the end of Head, so the batch waits until its own head is in.
+            Dim cmd As New MySql.Data.MySqlClient.MySqlCommand("START TRANSACTION; SELECT COUNT(*) FROM Head WHERE head_PK > 0 FOR UPDATE", other)
+            cmd.ExecuteScalar()
+            Dim batch = Threading.Tasks.Task.Run(Sub() BatchLogRFID(New List(Of field_RFID_str) From {Chip(2), Chip(3)}))
+            Do While CLng(Scalar("SELECT COUNT(*) FROM information_schema.PROCESSLIST WHERE DB = DATABASE() AND ID <> CONNECTION_ID() AND INFO LIKE '%INSERT INTO `Head`%'")) = 0
+                Threading.Thread.Sleep(50)
+            Loop
+            cmd.CommandText = "INSERT INTO Head (head_CartridgeNumber) VALUES (9); COMMIT"
+            cmd.ExecuteNonQuery()
+            batch.Wait()
+        End Using
+        Assert.Equal("1:1,2:1,3:1,9:0", Scalar("SELECT GROUP_CONCAT(head_CartridgeNumber, ':', (SELECT COUNT(*) FROM HeadSnapshot WHERE hdss_Head = head_PK) ORDER BY head_CartridgeNumber) FROM Head"))
+    End Sub
+
+    <Fact>
     Public Sub ApplicationColourBitIsDroppedInTheTablesAndRestoredFromAppColor()
         Dim keys = Codings()
         Dim p = Param("colour")

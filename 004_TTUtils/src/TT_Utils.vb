@@ -3050,8 +3050,6 @@ Public Module tt_utils
         Dim i_cmd As New MySqlCommand
         Dim result As String = ""
 
-        Dim lastItem As UInt64
-
         '-----------------------------------------------------------------------------------------------------
         ' Inserimento LOG HEAD
         '-----------------------------------------------------------------------------------------------------
@@ -3064,8 +3062,10 @@ Public Module tt_utils
                 ' All chips go into one command of several INSERT statements. Each parameter name
                 ' carries the chip index (@app0, @app1, ...) so the values of different chips
                 ' cannot clash. A code missing from its table makes its subselect return no row,
-                ' which SQL turns into NULL.
+                ' which SQL turns into NULL. Each head is followed by its starting snapshot of 0
+                ' drops, which takes the head's own key from LAST_INSERT_ID().
                 i_cmd.CommandText += vbCrLf + "INSERT INTO `Head`(`head_Application`, `head_Ink`, `head_Position`, `Head_Customer`, `head_FillDate`, `head_EndDate`, `head_Batch`, `head_CartridgeNumber`, `head_PurgeTime`, `head_ServiceTime`, `head_DropMax`, `head_DropWarning`, `head_Type`, `head_VFire`, `head_TFire`, `head_PulseWarming`, `head_MaxFrequency`) VALUES ((SELECT `app_PK` FROM `Application` WHERE `app_Code`=@app" & i & "), (SELECT `ink_PK` FROM `Ink` WHERE `ink_Code`=@ink" & i & "), @position" & i & ", (SELECT `cus_PK` FROM `Customer` WHERE `cus_Code`=@customer" & i & "), @filldate" & i & ", @enddate" & i & ", @batch" & i & ", @cartnumb" & i & ", @purgetime" & i & ", @servicetime" & i & ", @maxdrop" & i & ", @warningdrop" & i & ", @type" & i & ", @vfire" & i & ", @tfire" & i & ", @pulsewarm" & i & ", @maxfreq" & i & ");"
+                i_cmd.CommandText += vbCrLf + "INSERT INTO `HeadSnapshot` (`hdss_Head`, `hdss_DropCount`) VALUES (LAST_INSERT_ID(), 0);"
 
                 ' Bit 15 of the application word is the colour flag, and the Application table
                 ' holds the 15-bit code. So &H8005 (32773) is looked up as 5.
@@ -3105,29 +3105,6 @@ Public Module tt_utils
                 i_cmd.Parameters.AddWithValue("@maxfreq" & i, chip.max_freq)
             Next
         End With
-
-        executeSQL(i_cmd, result)
-
-        ' After a command of several INSERT statements, LastInsertedId holds the key of the last
-        ' row inserted, which is the head of the final chip in the list.
-        lastItem = i_cmd.LastInsertedId
-
-        '-----------------------------------------------------------------------------------------------------
-        ' Inserimento LOG HEAD SNAPSHOT
-        '-----------------------------------------------------------------------------------------------------
-
-        i_cmd = New MySqlCommand
-        i_cmd.CommandText = ""
-
-        ' The snapshot keys assume that the head rows of this batch got consecutive primary keys
-        ' ending at lastItem. With 3 chips and lastItem 120, the snapshots go to heads 118, 119
-        ' and 120.
-        For headId As Decimal = lastItem - (chips.Count - 1) To lastItem
-            i_cmd.CommandText += vbCrLf + "INSERT INTO `HeadSnapshot` (`hdss_Head`, `hdss_DropCount`) VALUES (@head" & headId & ", @dropcount" & headId & ");"
-
-            i_cmd.Parameters.AddWithValue("@head" & headId, headId)
-            i_cmd.Parameters.AddWithValue("@dropcount" & headId, 0)
-        Next
 
         executeSQL(i_cmd, result)
     End Sub
