@@ -36,10 +36,10 @@ Public Module tt_utils
     ''' it.
     ''' </summary>
     Public Sub WriteXML(ByVal path As String, ByRef param As Object)
-        Dim _FileStream As New System.IO.FileStream(path, IO.FileMode.Create)
-        Dim _Serializer As New XmlSerializer(param.GetType)
-        _Serializer.Serialize(_FileStream, param)
-        _FileStream.Close()
+        Using _FileStream As New System.IO.FileStream(path, IO.FileMode.Create)
+            Dim _Serializer As New XmlSerializer(param.GetType)
+            _Serializer.Serialize(_FileStream, param)
+        End Using
     End Sub
 
     ''' <summary>
@@ -47,12 +47,12 @@ Public Module tt_utils
     ''' throws.
     ''' </summary>
     Public Sub ReadXML(ByVal path As String, ByRef param As Object)
-        Dim _FileStream As New System.IO.FileStream(path, IO.FileMode.Open)
-        Dim _Serializer As New XmlSerializer(param.GetType)
-        ' The result replaces param. For a structure passed as Object, VB copies it back into the
-        ' caller's variable because the parameter is ByRef.
-        param = _Serializer.Deserialize(_FileStream)
-        _FileStream.Close()
+        Using _FileStream As New System.IO.FileStream(path, IO.FileMode.Open)
+            Dim _Serializer As New XmlSerializer(param.GetType)
+            ' The result replaces param. For a structure passed as Object, VB copies it back into
+            ' the caller's variable because the parameter is ByRef.
+            param = _Serializer.Deserialize(_FileStream)
+        End Using
     End Sub
 #End Region
 
@@ -119,6 +119,12 @@ Public Module tt_utils
         Dim dirTemp As String = System.IO.Path.GetTempPath
         Dim dirDesktop As String = My.Computer.FileSystem.SpecialDirectories.Desktop
         Dim newDirTemp As String = dirTemp + UpdateInfo.strNomeUpdate
+
+        ' An earlier folder with the same name is deleted first, so its files cannot go into the
+        ' new package.
+        If My.Computer.FileSystem.DirectoryExists(newDirTemp) Then
+            My.Computer.FileSystem.DeleteDirectory(newDirTemp, FileIO.DeleteDirectoryOption.DeleteAllContents)
+        End If
 
         ' creo la directory temporanea
         My.Computer.FileSystem.CreateDirectory(newDirTemp)
@@ -389,6 +395,7 @@ Public Module tt_utils
         ' Both files are split on CR and LF with empty entries removed, so blank lines and CRLF
         ' endings produce no rows.
         row = sr.ReadToEnd().Split(charSeparator, StringSplitOptions.RemoveEmptyEntries)
+        sr.Close()
 
         ReDim src(row.Length - 1)
         ReDim dst(row.Length - 1)
@@ -400,11 +407,10 @@ Public Module tt_utils
             dst(i) = row(i).Split(vbTab.ToCharArray, StringSplitOptions.RemoveEmptyEntries)(2)
         Next
 
-        sr.Close()
-
         sr = My.Computer.FileSystem.OpenTextFileReader(pathEC)
 
         row = sr.ReadToEnd().Split(charSeparator, StringSplitOptions.RemoveEmptyEntries)
+        sr.Close()
 
         For i = 0 To row.Length - 1
             dum = 0
@@ -431,7 +437,6 @@ Public Module tt_utils
         Next
 
         WriteXML(pathSave, errCoding)
-        sr.Close()
 
         MsgBox("finito !")
     End Sub
