@@ -335,6 +335,42 @@ Public Class MiniFBTests
         End Using
     End Sub
 #End Region
+
+#Region "Forms"
+    ''' <summary>Runs body on an STA thread of its own, as Allowed does; fails instead of hanging.</summary>
+    Private Shared Sub OwnThread(body As Action, Optional seconds As Integer = 60)
+        Dim failure As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                Try
+                                    body()
+                                Catch ex As Exception
+                                    failure = ex
+                                End Try
+                            End Sub) With {.IsBackground = True}
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        Assert.True(t.Join(TimeSpan.FromSeconds(seconds)), "not done within " & seconds & " s")
+        If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
+
+    <Fact>
+    Public Sub PrintListPreviewsAReadOnlyFile()
+        F.StopMain()
+        Dim ro = F.PutFile("readonly.prn", File.ReadAllBytes("Oriz_test.prn"))
+        Diagnostics.Process.Start("chattr", "+i " & ro).WaitForExit() ' read-only for root too
+        Try
+            OwnThread(Sub()
+                          Dim p As New MiniFBPrint ' not shown: its Load waits for the poller
+                          F.Answer(ro)
+                          Click(p, "cmdAddFile_Click")
+                          p.chkListBoxFilePrn.SelectedIndex = 0
+                          Assert.Equal(New Size(64, 32), p.picPreview.Image.Size)
+                      End Sub)
+        Finally
+            Diagnostics.Process.Start("chattr", "-i " & ro).WaitForExit()
+        End Try
+    End Sub
+#End Region
 End Class
 
 ''' <summary>Runs a class's tests in the order they are declared.</summary>

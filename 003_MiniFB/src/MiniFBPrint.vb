@@ -275,20 +275,18 @@ Public Class MiniFBPrint
         ' The upper bound is 2, so the array has three bytes. Only the first two are read.
         Dim HeaderBMP(2) As Byte
         Dim hide_file As System.IO.FileStream
-        hide_file = System.IO.File.Open(nome, System.IO.FileMode.Open)
+        hide_file = System.IO.File.Open(nome, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
         hide_file.Read(HeaderBMP, 0, 2)
 
         hide_file.Close()
         ' 0x42 0x4D is the BMP "BM" signature. Any other content shows the no-preview image.
         If ((HeaderBMP(0) = &H42) And (HeaderBMP(1) = &H4D)) Then 'file BMP
-            Dim fstr As New System.IO.FileStream(nome, System.IO.FileMode.Open)
-            Dim bmpa As Bitmap
-            ' Copying into a new Bitmap detaches it from the stream, so the stream can be closed
-            ' on the next line.
-            bmpa = New Bitmap(Image.FromStream(fstr))
-            Me.picPreview.Image = bmpa
-            fstr.Close()
+            Using fstr As New System.IO.FileStream(nome, System.IO.FileMode.Open, System.IO.FileAccess.Read), decoded As Image = Image.FromStream(fstr)
+                ' Copying into a new Bitmap detaches it from the stream, so the stream and the
+                ' decoded image can be released at End Using.
+                Me.picPreview.Image = New Bitmap(decoded)
+            End Using
         Else
             picPreview.Image = My.Resources.no_prv
         End If
