@@ -124,9 +124,10 @@ Public Class MiniFBPrint
                 For i As Integer = .CheckedItems.Count - 1 To 0 Step -1
                     ' This goes from the last checked item backwards, removing from filesToPrn
                     ' first. filesToPrn(i) must always hold the full path of Items(i), or previews
-                    ' and printing pick the wrong file.
-                    filesToPrn.RemoveAt(.Items.IndexOf(.CheckedItems(i)))
-                    .Items.Remove(.CheckedItems(i))
+                    ' and printing pick the wrong file. Entries go by index: two files may share a
+                    ' name.
+                    filesToPrn.RemoveAt(.CheckedIndices(i))
+                    .Items.RemoveAt(.CheckedIndices(i))
                 Next
             End If
         End With
