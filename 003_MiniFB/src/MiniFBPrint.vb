@@ -11,6 +11,7 @@ Public Class MiniFBPrint
         MiniFBTray.GUIPrint_open = False
         'thread gestionegui
         trdGestioneGui.Abort()
+        zoomForm.Dispose()
         Me.Close()
     End Sub
     Private Sub MiniFBPrint_Load(sender As Object, e As EventArgs) Handles Me.Load
