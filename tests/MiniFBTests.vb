@@ -370,6 +370,23 @@ Public Class MiniFBTests
             Diagnostics.Process.Start("chattr", "-i " & ro).WaitForExit()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ZoomDisposesEachPictureTheWheelReplacesButNotTheOriginal()
+        F.StopMain()
+        OwnThread(Sub()
+                      Using z As New frmZoomImage With {.originalImage = New Bitmap(64, 32)}
+                          z.Show()
+                          Dim wheel = Sub() Run(z, "picZoom_MouseWheel", z.picZoom, New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
+                          wheel()
+                          Dim first = z.picZoom.Image
+                          wheel()
+                          Assert.Throws(Of ArgumentException)(Function() first.Width) ' disposed
+                          Assert.Equal(New Size(77, 38), z.picZoom.Image.Size)
+                          Assert.Equal(64, z.originalImage.Width)
+                      End Using
+                  End Sub)
+    End Sub
 #End Region
 End Class
 

@@ -35,6 +35,9 @@ Public Class frmZoomImage
         If IsNothing(picZoom.Image) Then
             'Error
             picZoom.Image = temp_img
+        ElseIf temp_img IsNot originalImage Then
+            ' The picture it replaces is shown no more; the original is the caller's.
+            temp_img?.Dispose()
         End If
 
     End Sub
@@ -70,8 +73,12 @@ Public Class frmZoomImage
             ' Decrementiamo leggermente la scala e riproviamo
             Return Me.PictureBoxZoom(img, scale - 0.03)
         End Try
-        ' High quality options
-        Graphics.FromImage(dest).InterpolationMode = InterpolationMode.HighQualityBicubic
+        ' High quality options: the picture is drawn again with them, over the one just scaled
+        Using g = Graphics.FromImage(dest)
+            g.InterpolationMode = InterpolationMode.HighQualityBicubic
+            g.CompositingMode = CompositingMode.SourceCopy
+            g.DrawImage(img, 0, 0, resized_width, resized_height)
+        End Using
         ' Return image zoomed
         Return dest
 
