@@ -387,6 +387,24 @@ Public Class MiniFBTests
                       End Using
                   End Sub)
     End Sub
+
+    <Fact>
+    Public Sub OptionsWaitEndsWhenAJobSetsAndClearsInPrintingWhileIdle()
+        F.StopMain()
+        Tray.scenario = Sc.PRN_IDLE
+        Tray.InPrinting = True ' a job that the poller never sees out of idle
+        Dim clear As New Thread(Sub()
+                                    Thread.Sleep(1000)
+                                    Tray.InPrinting = False
+                                End Sub)
+        clear.Start()
+        OwnThread(Sub()
+                      Using o As New MiniFBOptions
+                          o.AttesaFineAttivita()
+                          Assert.True(o.Enabled)
+                      End Using
+                  End Sub, 15)
+    End Sub
 #End Region
 End Class
 

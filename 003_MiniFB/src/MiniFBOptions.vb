@@ -544,7 +544,7 @@ Public Class MiniFBOptions
         ' after-printing, or to set InPrinting. Until that happens the form stays disabled.
         ' Without this wait, the second loop would return at once, because the printer is still
         ' idle.
-        While (scenario = ScenarioPrinter.PRN_IN_AFTER_PRINTING) Or (scenario = ScenarioPrinter.PRN_IDLE) Or (InPrinting = True)
+        While ((scenario = ScenarioPrinter.PRN_IN_AFTER_PRINTING) Or (scenario = ScenarioPrinter.PRN_IDLE)) And (InPrinting = False)
             Application.DoEvents()
         End While
         ' This blocks the UI thread for 2 seconds between the two waits, and no messages are
