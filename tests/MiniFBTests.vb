@@ -405,6 +405,24 @@ Public Class MiniFBTests
                       End Using
                   End Sub, 15)
     End Sub
+
+    <Fact>
+    Public Sub StatusPanelColoursTheHeadsOnItsOwnThreadWithOrWithoutAPrinter()
+        F.StopMain()
+        OwnThread(Sub()
+                      Dim offUi = False
+                      Tray.Printer_on = False
+                      Dim s As New frmStatus
+                      AddHandler s.lblHeadStatus_T1.BackColorChanged, Sub() offUi = offUi Or s.InvokeRequired
+                      s.Show() ' Load starts the worker
+                      MiniFBFixture.WaitFor(Function() s.lblHeadStatus_T1.BackColor = Color.Red, pump:=True)
+                      GoodHeads()
+                      Tray.Printer_on = True
+                      MiniFBFixture.WaitFor(Function() s.lblHeadStatus_T1.BackColor = Color.Green, pump:=True)
+                      s.CloseFormSub()
+                      Assert.False(offUi)
+                  End Sub)
+    End Sub
 #End Region
 End Class
 

@@ -63,10 +63,10 @@ Public Class frmStatus
                 ChangeProgressBar(pbBarPrinting, 0)
                 ChangeMaxProgressBar(pbBarSendingImg, 0)
                 ChangeProgressBar(pbBarSendingImg, 0)
-                lblHeadStatus_T1.BackColor = Color.Red
-                lblHeadStatus_T2.BackColor = Color.Red
-                lblHeadStatus_T3.BackColor = Color.Red
-                lblHeadStatus_T4.BackColor = Color.Red
+                ColorLabel(lblHeadStatus_T1, Color.Red)
+                ColorLabel(lblHeadStatus_T2, Color.Red)
+                ColorLabel(lblHeadStatus_T3, Color.Red)
+                ColorLabel(lblHeadStatus_T4, Color.Red)
                 LabelVisible(lblHWT1, False)
                 LabelVisible(lblHWT2, False)
                 LabelVisible(lblHWT3, False)
@@ -79,7 +79,6 @@ Public Class frmStatus
                 ChangeProgressBar(prbInkLevel_T3, 0)
                 ChangeMaxProgressBar(prbInkLevel_T4, 0)
                 ChangeProgressBar(prbInkLevel_T4, 0)
-                ' The red head colours above are set directly rather than through ColorLabel.
                 Application.DoEvents()
             Else
                 Select Case scenario
@@ -190,24 +189,24 @@ Public Class frmStatus
                 ' section below can override it with yellow or red. When the head is within its
                 ' limit and below the warning level, green stays.
                 If Head(0).Status = &HF0 Then
-                    lblHeadStatus_T1.BackColor = Color.Green
+                    ColorLabel(lblHeadStatus_T1, Color.Green)
                 Else
-                    lblHeadStatus_T1.BackColor = Color.Red
+                    ColorLabel(lblHeadStatus_T1, Color.Red)
                 End If
                 If Head(1).Status = &HF0 Then
-                    lblHeadStatus_T2.BackColor = Color.Green
+                    ColorLabel(lblHeadStatus_T2, Color.Green)
                 Else
-                    lblHeadStatus_T2.BackColor = Color.Red
+                    ColorLabel(lblHeadStatus_T2, Color.Red)
                 End If
                 If Head(2).Status = &HF0 Then
-                    lblHeadStatus_T3.BackColor = Color.Green
+                    ColorLabel(lblHeadStatus_T3, Color.Green)
                 Else
-                    lblHeadStatus_T3.BackColor = Color.Red
+                    ColorLabel(lblHeadStatus_T3, Color.Red)
                 End If
                 If Head(3).Status = &HF0 Then
-                    lblHeadStatus_T4.BackColor = Color.Green
+                    ColorLabel(lblHeadStatus_T4, Color.Green)
                 Else
-                    lblHeadStatus_T4.BackColor = Color.Red
+                    ColorLabel(lblHeadStatus_T4, Color.Red)
                 End If
 
                 ' Bit 15 of Application1..3 picks the bar colour for T1..T3. Clear gives black,
@@ -234,7 +233,7 @@ Public Class frmStatus
                     ' With Drops at or above DropsMax the bar is emptied and the label turns red.
                     If Head(0).Drops < Head(0).DropsMax Then
                         If Head(0).Drops > Head(0).DropsWar Then
-                            lblHeadStatus_T1.BackColor = Color.Yellow
+                            ColorLabel(lblHeadStatus_T1, Color.Yellow)
                             LabelVisible(lblHWT1, True)
                         Else
                             LabelVisible(lblHWT1, False)
@@ -246,17 +245,17 @@ Public Class frmStatus
                         ' visibility it had from the previous pass.
                         ChangeMaxProgressBar(prbInkLevel_T1, 0)
                         ChangeProgressBar(prbInkLevel_T1, 0)
-                        lblHeadStatus_T1.BackColor = Color.Red
+                        ColorLabel(lblHeadStatus_T1, Color.Red)
                     End If
                 Else
                     ChangeMaxProgressBar(prbInkLevel_T1, 0)
                     ChangeProgressBar(prbInkLevel_T1, 0)
-                    lblHeadStatus_T1.BackColor = Color.Red
+                    ColorLabel(lblHeadStatus_T1, Color.Red)
                 End If
                 If Head(1).Status = &HF0 Then
                     If Head(1).Drops < Head(1).DropsMax Then
                         If Head(1).Drops > Head(1).DropsWar Then
-                            lblHeadStatus_T2.BackColor = Color.Yellow
+                            ColorLabel(lblHeadStatus_T2, Color.Yellow)
                             LabelVisible(lblHWT2, True)
                         Else
                             LabelVisible(lblHWT2, False)
@@ -266,17 +265,17 @@ Public Class frmStatus
                     Else
                         ChangeMaxProgressBar(prbInkLevel_T2, 0)
                         ChangeProgressBar(prbInkLevel_T2, 0)
-                        lblHeadStatus_T2.BackColor = Color.Red
+                        ColorLabel(lblHeadStatus_T2, Color.Red)
                     End If
                 Else
                     ChangeMaxProgressBar(prbInkLevel_T2, 0)
                     ChangeProgressBar(prbInkLevel_T2, 0)
-                    lblHeadStatus_T2.BackColor = Color.Red
+                    ColorLabel(lblHeadStatus_T2, Color.Red)
                 End If
                 If Head(2).Status = &HF0 Then
                     If Head(2).Drops < Head(2).DropsMax Then
                         If Head(2).Drops > Head(2).DropsWar Then
-                            lblHeadStatus_T3.BackColor = Color.Yellow
+                            ColorLabel(lblHeadStatus_T3, Color.Yellow)
                             LabelVisible(lblHWT3, True)
                         Else
                             LabelVisible(lblHWT3, False)
@@ -286,18 +285,18 @@ Public Class frmStatus
                     Else
                         ChangeMaxProgressBar(prbInkLevel_T3, 0)
                         ChangeProgressBar(prbInkLevel_T3, 0)
-                        lblHeadStatus_T3.BackColor = Color.Red
+                        ColorLabel(lblHeadStatus_T3, Color.Red)
                     End If
                 Else
                     ChangeMaxProgressBar(prbInkLevel_T3, 0)
                     ChangeProgressBar(prbInkLevel_T3, 0)
-                    lblHeadStatus_T3.BackColor = Color.Red
+                    ColorLabel(lblHeadStatus_T3, Color.Red)
                 End If
 
                 If Head(3).Status = &HF0 Then
                     If Head(3).Drops < Head(3).DropsMax Then
                         If Head(3).Drops > Head(3).DropsWar Then
-                            lblHeadStatus_T4.BackColor = Color.Yellow
+                            ColorLabel(lblHeadStatus_T4, Color.Yellow)
                             LabelVisible(lblHWT4, True)
                         Else
                             LabelVisible(lblHWT4, False)
@@ -307,12 +306,12 @@ Public Class frmStatus
                     Else
                         ChangeMaxProgressBar(prbInkLevel_T4, 0)
                         ChangeProgressBar(prbInkLevel_T4, 0)
-                        lblHeadStatus_T4.BackColor = Color.Red
+                        ColorLabel(lblHeadStatus_T4, Color.Red)
                     End If
                 Else
                     ChangeMaxProgressBar(prbInkLevel_T4, 0)
                     ChangeProgressBar(prbInkLevel_T4, 0)
-                    lblHeadStatus_T4.BackColor = Color.Red
+                    ColorLabel(lblHeadStatus_T4, Color.Red)
                 End If
             End If
             ' This sets the polling interval. Each pass makes many synchronous Invoke calls, so
