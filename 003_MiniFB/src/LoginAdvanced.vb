@@ -13,15 +13,16 @@ Public Class LoginAdvanced
         passwordText = PasswordTextBox.Text
 
         Dim encode As New UTF8Encoding
-        Dim md5 As New MD5CryptoServiceProvider
-        If ArraysEqual(md5.ComputeHash(encode.GetBytes(passwordText)), MiniFBTray.pOption.advancedPassword) Then
-            MiniFBTray.advanced_mode = True
-            MiniFBTray.mnuContAdvanced.Checked = True
-        Else
-            msgText = MiniFBTray._resources.GetString("WrongPsw")
-            msgTitle = "LOGIN"
-            MsgBox(msgText, MsgBoxStyle.SystemModal Or MsgBoxStyle.Information, msgTitle)
-        End If
+        Using md5 As New MD5CryptoServiceProvider
+            If ArraysEqual(md5.ComputeHash(encode.GetBytes(passwordText)), MiniFBTray.pOption.advancedPassword) Then
+                MiniFBTray.advanced_mode = True
+                MiniFBTray.mnuContAdvanced.Checked = True
+            Else
+                msgText = MiniFBTray._resources.GetString("WrongPsw")
+                msgTitle = "LOGIN"
+                MsgBox(msgText, MsgBoxStyle.SystemModal Or MsgBoxStyle.Information, msgTitle)
+            End If
+        End Using
 
 
         Me.Close()
