@@ -424,6 +424,20 @@ Public Class MiniFBTests
                   End Sub)
     End Sub
 #End Region
+
+#Region "Tray: status blocks, log and start"
+    <Fact>
+    Public Sub StatusPollsReadPrinterInfoAndSensorsAtTheirBlocksWidth()
+        F.StopMain()
+        File.WriteAllText(Path.Combine(F.State, "sensors.txt"), "8 16 32 255")
+        For i = 1 To 3 ' polls get back blocks freed before, with what was left past their two bytes
+            Tray.read_param = True
+            Run(GetType(Tray), "GetStatusPrn")
+            Assert.Equal({4711US, 60000US}, {Tray.printer_info.printer_number, Tray.printer_info.FillEnd4})
+            Assert.Equal({8US, 16US, 32US, 255US}, {Tray.Sensor.m1, Tray.Sensor.m2, Tray.Sensor.m3, Tray.Sensor.IO})
+        Next
+    End Sub
+#End Region
 End Class
 
 ''' <summary>Runs a class's tests in the order they are declared.</summary>

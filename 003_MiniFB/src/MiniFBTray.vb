@@ -897,7 +897,14 @@ Public Module MiniFBTray
         Dim p_hall_m As IntPtr = Marshal.AllocHGlobal(2)
         Dim p_hall_r As IntPtr = Marshal.AllocHGlobal(2)
         Dim p_IO As IntPtr = Marshal.AllocHGlobal(2)
-
+        ' All the blocks above, freed at both exits.
+        Dim blocks() As IntPtr = {p_nByte, p_nPkt, p_Scenario, p_Status_gbl, p_munC1, p_munC2, _
+            p_printer_number, p_customer_, p_Ink1, p_Ink2, p_Ink3, p_Ink4, _
+            p_application1, p_application2, p_application3, p_application4, p_FillEnd1, p_FillEnd2, p_FillEnd3, p_FillEnd4, _
+            p_DT1, p_DT2, p_DT3, p_DT4, p_offset_x, p_offset_y, p_offset_z, p_Zsubth, p_Errory, _
+            p_Hgroup1, p_Hgroup2, p_Hgroup3, p_Hgroup4, p_Tan1, p_Tan2, p_Tan3, p_Tan4, p_Tth1, p_Tth2, p_Tth3, p_Tth4, _
+            p_numDrop1, p_numDrop2, p_numDrop3, p_numDrop4, p_numDropMax1, p_numDropMax2, p_numDropMax3, p_numDropMax4, _
+            p_numDropWarning1, p_numDropWarning2, p_numDropWarning3, p_numDropWarning4, p_drop, p_hall_l, p_hall_m, p_hall_r, p_IO}
 
         dll_error = dll_interface.GetPrinterStatus(0, p_Scenario, _
                                                    p_Status_gbl, _
@@ -906,6 +913,9 @@ Public Module MiniFBTray
 
         If dll_error = -205 Or dll_error = -1 Then
             scenario = ScenarioPrinter.PRN_NO_STATE
+            For Each block As IntPtr In blocks
+                Marshal.FreeHGlobal(block)
+            Next
             Exit Sub
         End If
 
@@ -979,20 +989,20 @@ Public Module MiniFBTray
                                     p_offset_z, _
                                     p_Zsubth, _
                                     p_Errory)
-            printer_info.printer_number = CType(Marshal.ReadIntPtr(p_printer_number), UInt16)
-            printer_info.customer = CType(Marshal.ReadIntPtr(p_customer_), UInt16)
-            printer_info.Ink1 = CType(Marshal.ReadIntPtr(p_Ink1), UInt16)
-            printer_info.Ink2 = CType(Marshal.ReadIntPtr(p_Ink2), UInt16)
-            printer_info.Ink3 = CType(Marshal.ReadIntPtr(p_Ink3), UInt16)
-            printer_info.Ink4 = CType(Marshal.ReadIntPtr(p_Ink4), UInt16)
-            printer_info.Application1 = CType(Marshal.ReadIntPtr(p_application1), UInt16)
-            printer_info.Application2 = CType(Marshal.ReadIntPtr(p_application2), UInt16)
-            printer_info.Application3 = CType(Marshal.ReadIntPtr(p_application3), UInt16)
-            printer_info.Application4 = CType(Marshal.ReadIntPtr(p_application4), UInt16)
-            printer_info.FillEnd1 = CType(Marshal.ReadIntPtr(p_FillEnd1), UInt16)
-            printer_info.FillEnd2 = CType(Marshal.ReadIntPtr(p_FillEnd2), UInt16)
-            printer_info.FillEnd3 = CType(Marshal.ReadIntPtr(p_FillEnd3), UInt16)
-            printer_info.FillEnd4 = CType(Marshal.ReadIntPtr(p_FillEnd4), UInt16)
+            printer_info.printer_number = CType(Marshal.ReadInt16(p_printer_number) And &HFFFF, UInt16)
+            printer_info.customer = CType(Marshal.ReadInt16(p_customer_) And &HFFFF, UInt16)
+            printer_info.Ink1 = CType(Marshal.ReadInt16(p_Ink1) And &HFFFF, UInt16)
+            printer_info.Ink2 = CType(Marshal.ReadInt16(p_Ink2) And &HFFFF, UInt16)
+            printer_info.Ink3 = CType(Marshal.ReadInt16(p_Ink3) And &HFFFF, UInt16)
+            printer_info.Ink4 = CType(Marshal.ReadInt16(p_Ink4) And &HFFFF, UInt16)
+            printer_info.Application1 = CType(Marshal.ReadInt16(p_application1) And &HFFFF, UInt16)
+            printer_info.Application2 = CType(Marshal.ReadInt16(p_application2) And &HFFFF, UInt16)
+            printer_info.Application3 = CType(Marshal.ReadInt16(p_application3) And &HFFFF, UInt16)
+            printer_info.Application4 = CType(Marshal.ReadInt16(p_application4) And &HFFFF, UInt16)
+            printer_info.FillEnd1 = CType(Marshal.ReadInt16(p_FillEnd1) And &HFFFF, UInt16)
+            printer_info.FillEnd2 = CType(Marshal.ReadInt16(p_FillEnd2) And &HFFFF, UInt16)
+            printer_info.FillEnd3 = CType(Marshal.ReadInt16(p_FillEnd3) And &HFFFF, UInt16)
+            printer_info.FillEnd4 = CType(Marshal.ReadInt16(p_FillEnd4) And &HFFFF, UInt16)
             ' Only the low byte of each DT value is used, read as a signed byte. For example, 254
             ' becomes -(256 - 254) = -2 and 129 becomes -127. 128 itself stays +128 because the
             ' test is strictly greater than &H80.
@@ -1120,10 +1130,13 @@ Public Module MiniFBTray
 
 
         dll_interface.GetSensorInfo(0, p_hall_l, p_hall_m, p_hall_r, p_IO)
-        If Marshal.ReadInt32(p_hall_l) >= 0 Then Sensor.m1 = CType(Marshal.ReadInt32(p_hall_l), UInt16)
-        If Marshal.ReadInt32(p_hall_m) >= 0 Then Sensor.m2 = CType(Marshal.ReadInt32(p_hall_m), UInt16)
-        If Marshal.ReadInt32(p_hall_r) >= 0 Then Sensor.m3 = CType(Marshal.ReadInt32(p_hall_r), UInt16)
-        If Marshal.ReadInt32(p_IO) >= 0 Then Sensor.IO = CType(Marshal.ReadInt32(p_IO), UInt16)
+        If Marshal.ReadInt16(p_hall_l) >= 0 Then Sensor.m1 = CType(Marshal.ReadInt16(p_hall_l), UInt16)
+        If Marshal.ReadInt16(p_hall_m) >= 0 Then Sensor.m2 = CType(Marshal.ReadInt16(p_hall_m), UInt16)
+        If Marshal.ReadInt16(p_hall_r) >= 0 Then Sensor.m3 = CType(Marshal.ReadInt16(p_hall_r), UInt16)
+        If Marshal.ReadInt16(p_IO) >= 0 Then Sensor.IO = CType(Marshal.ReadInt16(p_IO), UInt16)
+        For Each block As IntPtr In blocks
+            Marshal.FreeHGlobal(block)
+        Next
 
     End Sub
 

@@ -647,19 +647,18 @@ void ReadVariable(int16_t *v1, int16_t *v2, int16_t *v3, int16_t *v4, int16_t *v
     UNLOCK();
 }
 
-/* The nine words MiniFBTray reads with ReadIntPtr are written as 32-bit values (the low word
- * of an IntPtr); the rest, read as bytes or Int16, as 16-bit values. */
-short GetPrinterInfo(short H, int32_t *printer_number, int32_t *customer,
-                     int32_t *InkT1, int32_t *InkT2, int32_t *InkT3, int32_t *InkT4,
-                     int32_t *App1, int32_t *App2, int32_t *App3, int32_t *App4,
-                     int32_t *FillEnd1, int32_t *FillEnd2, int32_t *FillEnd3, int32_t *FillEnd4,
+/* Each value is written as 16 bits, the two-byte blocks MiniFBTray passes. */
+short GetPrinterInfo(short H, int16_t *printer_number, int16_t *customer,
+                     int16_t *InkT1, int16_t *InkT2, int16_t *InkT3, int16_t *InkT4,
+                     int16_t *App1, int16_t *App2, int16_t *App3, int16_t *App4,
+                     int16_t *FillEnd1, int16_t *FillEnd2, int16_t *FillEnd3, int16_t *FillEnd4,
                      int16_t *DT1, int16_t *DT2, int16_t *DT3, int16_t *DT4,
                      int16_t *offset_x, int16_t *offset_y, int16_t *offset_z,
                      int16_t *Zsubth, int16_t *ErrY)
 {
     uint8_t p[PARAM_SIZE];
-    int32_t *ink[4] = { InkT1, InkT2, InkT3, InkT4 }, *app[4] = { App1, App2, App3, App4 };
-    int32_t *fe[4] = { FillEnd1, FillEnd2, FillEnd3, FillEnd4 };
+    int16_t *ink[4] = { InkT1, InkT2, InkT3, InkT4 }, *app[4] = { App1, App2, App3, App4 };
+    int16_t *fe[4] = { FillEnd1, FillEnd2, FillEnd3, FillEnd4 };
     int16_t *dt[4] = { DT1, DT2, DT3, DT4 };
     int i;
     if (!present()) return R_NOPRN;
@@ -715,9 +714,9 @@ short GetHeadsInfo(short H, int16_t *s1, int16_t *s2, int16_t *s3, int16_t *s4,
     return R_OK;
 }
 
-/* Written as 32-bit values: MiniFBTray reads them with ReadInt32. */
-short GetSensorInfo(short H, int32_t *SensMotX, int32_t *SensMotY, int32_t *SensMotZ,
-                    int32_t *SensGPIO)
+/* Written as 16-bit values, the two-byte blocks MiniFBTray passes. */
+short GetSensorInfo(short H, int16_t *SensMotX, int16_t *SensMotY, int16_t *SensMotZ,
+                    int16_t *SensGPIO)
 {
     long long v[4];
     if (!present()) return R_NOPRN;
