@@ -437,6 +437,28 @@ Public Class MiniFBTests
             Assert.Equal({8US, 16US, 32US, 255US}, {Tray.Sensor.m1, Tray.Sensor.m2, Tray.Sensor.m3, Tray.Sensor.IO})
         Next
     End Sub
+
+    <Fact>
+    Public Sub AStoredAutoPrintFolderThatIsGoneLeavesAutoPrintOff()
+        F.StopMain()
+        Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\MiniFB_ctrl", "ActiveDir", Path.Combine(F.Root, "gone"))
+        Try
+            Run(GetType(Tray), "Init") ' as main starts
+            Assert.False(Tray.auto_print OrElse Tray.mnuContAutoPrint.Checked)
+            Menu(Tray.mnuContAutoPrint) ' turned on from the menu: sent to Option as with no folder
+            Assert.True(F.Said(R("WarningAutoprint1")) AndAlso Not Tray.auto_print)
+        Finally ' ends what main's end and the fixture's Dispose would
+            For Each name In {"trdGestioneGui", "trdGestioneDLL"}
+                Dim worker = DirectCast(Field(name), Thread)
+                worker.Abort() : worker.Join()
+            Next
+            DirectCast(Field("Watcher_DeviceChangeEvent"), IDisposable).Dispose()
+            Dim handler = Function(name As String, t As Type) [Delegate].CreateDelegate(t, GetType(Tray).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static))
+            RemoveHandler Application.ApplicationExit, DirectCast(handler("OnExiting", GetType(EventHandler)), EventHandler)
+            RemoveHandler SystemEvents.SessionEnding, DirectCast(handler("OnShuttingdown", GetType(SessionEndingEventHandler)), SessionEndingEventHandler)
+            RemoveHandler SystemEvents.SessionEnded, DirectCast(handler("OnShutdown", GetType(SessionEndedEventHandler)), SessionEndedEventHandler)
+        End Try
+    End Sub
 #End Region
 End Class
 

@@ -288,8 +288,8 @@ Public Module MiniFBTray
         End With
         auto_print = False
         ' auto_folder comes from the registry. In VB string comparison Nothing equals "", so a
-        ' missing ActiveDir value also leaves auto print off.
-        If auto_folder <> "" Then
+        ' missing ActiveDir value also leaves auto print off, as does a folder no longer there.
+        If auto_folder <> "" AndAlso Directory.Exists(auto_folder) Then
             mnuContAutoPrint.Checked = True
             AutoPrintON()
         End If
@@ -512,9 +512,9 @@ Public Module MiniFBTray
                 ' auto print on.
                 If Not CType(sender, MenuItem).Checked Then
                     CType(sender, MenuItem).Checked = False
-                    ' The watched folder comes from the registry. Without one, auto print cannot
-                    ' start.
-                    If auto_folder = "" Then
+                    ' The watched folder comes from the registry. Without one, or with one no
+                    ' longer there, auto print cannot start.
+                    If auto_folder = "" OrElse Not Directory.Exists(auto_folder) Then
                         MsgBox(_resources.GetString("WarningAutoprint1"), _
                                   CType(vbInformation + vbSystemModal, MsgBoxStyle), _
                                   _resources.GetString("WarningAutoprint1Title"))
