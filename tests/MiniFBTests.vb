@@ -439,6 +439,17 @@ Public Class MiniFBTests
     End Sub
 
     <Fact>
+    Public Sub TheFirstLogEntryCreatesTheLog()
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", F.Root) ' LocalApplicationData
+        Try
+            Tray.GestoreLogFile2(Tray.Type_log.LOG_PRINT_END)
+            Assert.EndsWith(" Print job end!", File.ReadAllLines(Path.Combine(F.Root, "MiniFB", "MFB.log")).Single())
+        Finally
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AStoredAutoPrintFolderThatIsGoneLeavesAutoPrintOff()
         F.StopMain()
         Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\MiniFB_ctrl", "ActiveDir", Path.Combine(F.Root, "gone"))

@@ -1480,8 +1480,8 @@ Public Module MiniFBTray
     End Function
 
     ''' <summary>
-    ''' Appends one entry of the given type to MFB.log under the local application data folder.
-    ''' Nothing is written when FileFree returns False.
+    ''' Appends one entry of the given type to MFB.log under the local application data folder,
+    ''' creating it if missing. Nothing is written while another process holds it.
     ''' </summary>
     Public Sub GestoreLogFile2(ByVal type_str As Type_log)
         Dim path As String, vFileStream As FileStream, vStreamWriter As StreamWriter
@@ -1493,7 +1493,7 @@ Public Module MiniFBTray
         If Not Directory.Exists(path) Then
             System.IO.Directory.CreateDirectory(path)
         End If
-        If FileFree(path & "\MFB.log") Then
+        If Not File.Exists(path & "\MFB.log") OrElse FileFree(path & "\MFB.log") Then
             vFileStream = New FileStream(path & "\MFB.log", FileMode.Append, FileAccess.Write)
             ' Encoding.Default is the system ANSI code page.
             vStreamWriter = New StreamWriter(vFileStream, System.Text.Encoding.Default)
