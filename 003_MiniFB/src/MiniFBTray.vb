@@ -1505,7 +1505,11 @@ Public Module MiniFBTray
                 Dim strYear As String
                 strYear = thisDate.Year.ToString(System.Globalization.CultureInfo.CurrentCulture)
                 strDay = thisDate.Day.ToString(System.Globalization.CultureInfo.CurrentCulture)
-                File.Copy("MFB.log", "MFB" & strDay & "-" & strMonth & "-" & strYear & "-" & ".log", True)
+                ' The full log is kept as a dated copy and the log starts again empty.
+                vStreamWriter.Close()
+                File.Copy(path & "\MFB.log", path & "\MFB" & strDay & "-" & strMonth & "-" & strYear & "-" & ".log", True)
+                vFileStream = New FileStream(path & "\MFB.log", FileMode.Create, FileAccess.Write)
+                vStreamWriter = New StreamWriter(vFileStream, System.Text.Encoding.Default)
             End If
             Select Case type_str
                 Case Type_log.LOG_INIT
