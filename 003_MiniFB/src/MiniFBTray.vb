@@ -1231,14 +1231,14 @@ Public Module MiniFBTray
                                            p_fifo_printer_out, _
                                            p_DllScenario)
 
-                current_print.TotalImagePacketToSend = CType(Marshal.ReadInt16(p_ctrvarTotalblocks), UInt16)
-                current_print.ImagePacket = CType(Marshal.ReadInt16(p_ctrvarCurrentblocks), UInt16)
-                current_print.TotalImageStrip = CType(Marshal.ReadInt16(p_ctrvarTotalStripe), UInt16)
-                current_print.ImageStrip = CType(Marshal.ReadInt16(p_ctrvarCurrentStripe), UInt16)
-                current_print.StatusPrinter_glb = CType(Marshal.ReadInt16(p_status_gbl), UInt16)
-                current_print.TotalPrnStrip = CType(Marshal.ReadInt16(p_fifo_printer_total), UInt16)
-                current_print.PrnStrip = CType(Marshal.ReadInt16(p_fifo_printer_out), UInt16)
-                current_print.DllScenario = CType(Marshal.ReadInt16(p_DllScenario), UInt16)
+                current_print.TotalImagePacketToSend = CType(Marshal.ReadInt16(p_ctrvarTotalblocks) And &HFFFF, UInt16)
+                current_print.ImagePacket = CType(Marshal.ReadInt16(p_ctrvarCurrentblocks) And &HFFFF, UInt16)
+                current_print.TotalImageStrip = CType(Marshal.ReadInt16(p_ctrvarTotalStripe) And &HFFFF, UInt16)
+                current_print.ImageStrip = CType(Marshal.ReadInt16(p_ctrvarCurrentStripe) And &HFFFF, UInt16)
+                current_print.StatusPrinter_glb = CType(Marshal.ReadInt16(p_status_gbl) And &HFFFF, UInt16)
+                current_print.TotalPrnStrip = CType(Marshal.ReadInt16(p_fifo_printer_total) And &HFFFF, UInt16)
+                current_print.PrnStrip = CType(Marshal.ReadInt16(p_fifo_printer_out) And &HFFFF, UInt16)
+                current_print.DllScenario = CType(Marshal.ReadInt16(p_DllScenario) And &HFFFF, UInt16)
                 ' The first progress read after a print command also clears send_image.
                 send_image = False
             Else
