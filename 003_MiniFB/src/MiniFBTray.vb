@@ -404,6 +404,7 @@ Public Module MiniFBTray
         Dim reg_key_1 As RegistryKey
         reg_key_1 = Registry.CurrentUser.OpenSubKey("SOFTWARE\MiniFB_ctrl", True)
         If reg_key_1 Is Nothing OrElse reg_key_1.GetValue("CommandLineArgs", Nothing) Is Nothing Then
+            If reg_key_1 IsNot Nothing Then reg_key_1.Close()
             reg_key_1 = Registry.CurrentUser.CreateSubKey("SOFTWARE\MiniFB_ctrl")
         End If
         reg_key_1.SetValue("CommandLineArgs", strText)
@@ -476,8 +477,11 @@ Public Module MiniFBTray
         nfiIcona.Dispose()
         trdGestioneGui.Abort()
         trdGestioneDLL.Abort()
-        Watcher_DeviceChangeEvent.Stop()
-        Watcher_DeviceChangeEvent.Dispose()
+        ' Nothing when its setup in Init failed.
+        If Watcher_DeviceChangeEvent IsNot Nothing Then
+            Watcher_DeviceChangeEvent.Stop()
+            Watcher_DeviceChangeEvent.Dispose()
+        End If
     End Sub
 
     Public Sub mnuMenuContestuale(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuContPrinter.Click, _
@@ -1641,6 +1645,7 @@ Public Module MiniFBTray
             If auto_folder = "" Then
                 'If the directory is empty (never use autoprint folders selection) 
                 MsgBox("No autoprint folder selected")
+                reg_key.Close()
                 Exit Sub
             End If
             ' The watcher's print checks the heads, so the copy waits for the printer's first status.
@@ -1650,8 +1655,8 @@ Public Module MiniFBTray
             My.Computer.FileSystem.CopyFile(strFile, auto_folder & "\" & VB.Now().Millisecond & ".prn", True)
             reg_key.SetValue("CommandLineArgs", "")
             reg_key.Flush()
-            reg_key.Close()
         End If
+        reg_key.Close()
     End Sub
 
     Friend Function GetVersion() As String
