@@ -227,6 +227,13 @@ Public Class JackCubeTests
         Dim pkg = Package("Config A")
         OnUi(Sub()
                  Dim f = Start(pkg)
+                 Dim number = Jack_Cube.My.MyProject.Forms.frmPrinterNumber
+                 For Each t In {"", "4a", "65536"} ' refused with a message, not an exception
+                     number.txtPrintNumber.Text = t
+                     Click(number, "Button1_Click")
+                 Next
+                 Assert.False(number.fine_prc)
+                 Assert.True(Said("Please, type a printer number"))
                  Dim mcb = f.UpdateInfo.strMCBPath
                  File.Move(mcb, mcb & ".away")
                  Click(f, "FwMCBToolStripMenuItem_Click")
@@ -236,6 +243,13 @@ Public Class JackCubeTests
                  File.Move(mcb & ".away", mcb)
                  Click(f, "FwMCBToolStripMenuItem_Click")
                  Assert.Equal("Fw MCB completed", f.lblProgress.Text)
+                 Directory.CreateDirectory(Path.Combine(State, "param.bin.tmp")) ' the board takes no parameters
+                 Click(f, "ParametersToolStripMenuItem_Click")
+                 Assert.True(Said("Upload Parameters fail! (err: -3)"))
+                 Dim mb = f.UpdateInfo.strMB100Path
+                 File.Move(mb, mb & ".away")
+                 Click(f, "FwMBToolStripMenuItem_Click") ' the upload's failure, not the closing call's result
+                 Assert.Equal("Fw MB failed", f.lblProgress.Text)
              End Sub)
         Assert.Equal(815US, Board().printer.printer_number)
         Assert.Equal("mcb.hex", System.Text.Encoding.ASCII.GetString(Memory("fw_mcb.bin")))

@@ -318,7 +318,9 @@ Public Class Form1
         esito = flashFirstFreeSector(0)
         ptrByte = String2Pointer(Path)
         esito = UploadBitstreamMB(0, ptrByte)
-        esito = flashFirstFreeSector(0)
+        ' The closing sector call runs after a failed upload too, but the upload's failure stays
+        ' in esito.
+        If esito < 0 Then flashFirstFreeSector(0) Else esito = flashFirstFreeSector(0)
 
         ResetFPGA(0)
         ' finito is set only after the reset and the 10 s wait. The UI polling loop and any

@@ -7,8 +7,13 @@ Public Class frmPrinterNumber
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        ' Accepts only 0 to 65535; other text throws before fine_prc is set.
-        serialNumber = UInt16.Parse(txtPrintNumber.Text)
+        ' Accepts only 0 to 65535; other text is refused with a message and fine_prc stays False.
+        Dim n As UInt16
+        If Not UInt16.TryParse(txtPrintNumber.Text, n) Then
+            MsgBox("Please, type a printer number from 0 to 65535", MsgBoxStyle.Exclamation, "Printer number")
+            Exit Sub
+        End If
+        serialNumber = n
         fine_prc = True
     End Sub
 End Class
