@@ -198,6 +198,9 @@ Public Class JackCubeTests
                  Assert.Equal(New Size(2, 2), f.picLogo.Image.Size)
                  Assert.Equal({"English (Ver. 0)", "FPGA 100"}, {f.cmbDic.Text, f.cmbFPGAVer.Text})
                  Assert.True(f.cmdUpdate.Visible AndAlso f.cmdUpdate.Enabled)
+
+                 Run(f, "ReadTT", tooNew) ' refused again: the package loaded before stays, to be flashed
+                 Assert.Equal({Tag & "Config A", "Config A", "English (Ver. 0)", "FPGA 100"}, {f.UpdateInfo.strNomeUpdate, f.parameters.config.name, f.cmbDic.Text, f.cmbFPGAVer.Text})
              End Sub)
     End Sub
 

@@ -663,21 +663,20 @@ Public Class Form1
     End Sub
 
     Private Sub ReadTT(path As String)
-        cmbDic.Items.Clear()
-        cmbFPGAVer.Items.Clear()
+        Dim info As New update_str
+        TT_Utils.tt_utils.OpenPacchettoDiAggiornamento(info, path)
 
-        TT_Utils.tt_utils.OpenPacchettoDiAggiornamento(UpdateInfo, path)
-
-        ' parameters is replaced before the version check, so a rejected package still leaves its
-        ' parameters loaded.
-        ReadXML(UpdateInfo.strXMLPath, parameters)
-        Dim v As System.Version = New System.Version(UpdateInfo.J3Version)
-        ' A package that requires a newer J3 version than this build is refused before any label
-        ' or combo is filled.
+        Dim v As System.Version = New System.Version(info.J3Version)
+        ' A package that requires a newer J3 version than this build is refused before its info,
+        ' its parameters, any label or combo take its place: the package loaded before stays.
         If My.Application.Info.Version.CompareTo(v) < 0 Then
             MsgBox("The current version of J3 is not update." & vbCrLf & "Update the software before update the printer")
             Exit Sub
         End If
+        cmbDic.Items.Clear()
+        cmbFPGAVer.Items.Clear()
+        UpdateInfo = info
+        ReadXML(UpdateInfo.strXMLPath, parameters)
 
         lblPathPar.Text = parameters.config.name
         picLogo.Image = Base64ToImage(parameters.config.logo)
