@@ -313,6 +313,14 @@ Public Class JackCubeTests
                      ReadXML(Path.Combine(folder, "info.xml"), saved)
                      Assert.Equal({"mcb.hex", "True"}, {saved.strMCBPath, CStr(saved.customParam)})
                      Assert.True(File.Exists(f.UpdateInfo.strMCBPath) AndAlso Not f.UpdateInfo.customParam) ' the loaded package keeps its own
+
+                     Directory.CreateDirectory(Path.Combine(State, "param.bin.tmp")) ' the board takes no parameters
+                     Click(forms.OptionForm, "btnWrite_Click")
+                     Assert.True(Said("SetParameterInFB() failed with return code:-3"))
+                     forms.OptionForm.txtServiceTime.Text = "" ' refused with a message, not an exception
+                     Dim shownBefore = Messages.Count
+                     Click(forms.OptionForm, "btnSaveConf_Click")
+                     Assert.Equal(shownBefore + 1, Messages.Count)
                  End Sub)
             Assert.Equal(2500S, Board().printer.Offset_x)
         Finally

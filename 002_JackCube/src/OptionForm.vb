@@ -127,8 +127,8 @@ Public Class OptionForm
 
             With .motor(0)
                 conv = .conversion_factor_mm2step / 1.0E+12
-                ' Parse throws on empty or non-digit text. During a device write, WriteInMiniFB
-                ' catches this and shows the message.
+                ' Parse throws on empty or non-digit text. WriteInMiniFB and SaveConfiguration
+                ' catch this and show the message.
                 .position_max = CUInt(UInteger.Parse(txtPosMaxM1.Text) * conv)
                 .position_capping = CUInt(UInteger.Parse(txtCappingM1.Text) * conv)
             End With
@@ -185,7 +185,12 @@ Public Class OptionForm
     'save the new configuration to file and pack it in an update file
     Private Sub SaveConfiguration()
         'read all information from the Form and update the global variable parameters
-        ReadFormValues()
+        Try
+            ReadFormValues()
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            Exit Sub
+        End Try
         'take out the WorkingDirectory from .strXmlPath
         Dim destPath As String
         ' The new package's info is a copy: the loaded package keeps its full paths.
@@ -242,11 +247,16 @@ Public Class OptionForm
                 Exit Sub
             End If
             'Send data
-            Form1.logAP(My.User.Name, "Modify parameters", CStr(mod_param.printer.printer_number))
             Form1.SaveImportantParameter()
             ReadFormValues()
-            SetParameterInFB(0, mod_param)
-            MsgBox("Write complete")
+            ' Logged once mod_param holds the form's values and the board's printer number.
+            Form1.logAP(My.User.Name, "Modify parameters", CStr(mod_param.printer.printer_number))
+            retCode = SetParameterInFB(0, mod_param)
+            If retCode < 0 Then
+                MsgBox("SetParameterInFB() failed with return code:" & retCode.ToString)
+            Else
+                MsgBox("Write complete")
+            End If
             Form1.UpdateLabelInfoPrinter()
             PopulateMiniFB()
         Catch ex As Exception
