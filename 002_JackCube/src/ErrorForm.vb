@@ -33,7 +33,8 @@ Public Class ErrorForm
         Try
             ind = listError.SelectedIndex
             If Not IsNumeric(ind) Then Exit Sub
-            If ind < 0 Then Exit Sub
+            ' The placeholder row of an empty log stands for no entry of edb.
+            If ind < 0 OrElse listError.Items(ind) = "No error found" Then Exit Sub
         Catch ex As Exception
             MsgBox("Error: " & ex.Message)
             Exit Sub

@@ -377,6 +377,7 @@ Public Class Form1
         s = Marshal.AllocHGlobal(2)
 
         Dim Resp As Integer = GetPrinterStatus(0, h, m, f, s)
+        Marshal.FreeHGlobal(h) : Marshal.FreeHGlobal(m) : Marshal.FreeHGlobal(f) : Marshal.FreeHGlobal(s)
         If IsNothing(Resp) = False Then
             ' risposto becomes True only when GetPrinterStatus returns 1. Any other result leaves
             ' ChkFwResponding to time out.
@@ -733,9 +734,9 @@ Public Class Form1
 
     Private Function Base64ToImage(base64String As String) As Image
         Dim imageBytes As Byte() = Convert.FromBase64String(base64String)
-        Using imageStream As MemoryStream = New MemoryStream(imageBytes, 0, imageBytes.Length)
-            Base64ToImage = Image.FromStream(imageStream)
-        End Using
+        ' The image reads from its stream for as long as it lives, so the stream is not disposed.
+        Dim imageStream As MemoryStream = New MemoryStream(imageBytes, 0, imageBytes.Length)
+        Base64ToImage = Image.FromStream(imageStream)
         Return Base64ToImage
     End Function
 
