@@ -85,8 +85,9 @@ Public Class JackCubeTests
     End Function
 
     ''' <summary>Runs body on a UI thread of its own while a watcher closes each message box, keeping
-    ''' its text, and answers frmPrinterNumber with 815; then stops Form1's device watcher and
-    ''' disposes the thread's default instances. Fails instead of hanging after 150 s.</summary>
+    ''' its text, and answers frmPrinterNumber with 815 (the first one shown is closed by its X); then
+    ''' stops Form1's device watcher and disposes the thread's default instances. Fails instead of
+    ''' hanging after 150 s.</summary>
     Private Sub OnUi(body As Action)
         Dim failure As Exception = Nothing
         Dim running = True
@@ -94,6 +95,7 @@ Public Class JackCubeTests
         Dim watcher As New Thread(
             Sub()
                 Dim seen As New HashSet(Of Form)
+                Dim closedNumber = False
                 While running
                     Thread.Sleep(100)
                     Try
@@ -101,6 +103,9 @@ Public Class JackCubeTests
                             If Not seen.Add(f) Then Continue For
                             If f.GetType() Is box Then
                                 Messages.Enqueue(CStr(box.GetField("msgbox_text", Flags).GetValue(f)))
+                                f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                            ElseIf TypeOf f Is frmPrinterNumber AndAlso Not closedNumber Then ' first closed by its X
+                                closedNumber = True
                                 f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
                             ElseIf TypeOf f Is frmPrinterNumber Then
                                 Dim n = DirectCast(f, frmPrinterNumber)

@@ -256,6 +256,8 @@ Public Class Form1
             frmPrinterNumber.Focus()
             Application.DoEvents()
             Do Until frmPrinterNumber.fine_prc = True
+                ' Closed by its X, the dialog is shown again: the loop ends only with a number.
+                If Not frmPrinterNumber.Visible Then frmPrinterNumber.Visible = True
                 System.Windows.Forms.Application.DoEvents()
             Loop
             parametersMiniFB.printer.printer_number = frmPrinterNumber.serialNumber
