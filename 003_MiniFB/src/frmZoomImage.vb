@@ -65,7 +65,7 @@ Public Class frmZoomImage
         ' Draw image
         Dim dest As Bitmap
         Try
-            dest = New Bitmap(img, resized_width, resized_height)
+            dest = New Bitmap(resized_width, resized_height)
         Catch ex As Exception
             dest = Nothing
             ' Raggiunta la massima dimensione dell'immagine
@@ -73,7 +73,7 @@ Public Class frmZoomImage
             ' Decrementiamo leggermente la scala e riproviamo
             Return Me.PictureBoxZoom(img, scale - 0.03)
         End Try
-        ' High quality options: the picture is drawn again with them, over the one just scaled
+        ' High quality options: the picture is scaled into dest with them
         Using g = Graphics.FromImage(dest)
             g.InterpolationMode = InterpolationMode.HighQualityBicubic
             g.CompositingMode = CompositingMode.SourceCopy
