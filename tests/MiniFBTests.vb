@@ -340,13 +340,7 @@ Public Class MiniFBTests
     ''' <summary>Runs body on an STA thread of its own, as Allowed does; fails instead of hanging.</summary>
     Private Shared Sub OwnThread(body As Action, Optional seconds As Integer = 60)
         Dim failure As Exception = Nothing
-        Dim t As New Thread(Sub()
-                                Try
-                                    body()
-                                Catch ex As Exception
-                                    failure = ex
-                                End Try
-                            End Sub) With {.IsBackground = True}
+        Dim t As New Thread(Sub() failure = MiniFBFixture.Catching(body)) With {.IsBackground = True}
         t.SetApartmentState(ApartmentState.STA)
         t.Start()
         Assert.True(t.Join(TimeSpan.FromSeconds(seconds)), "not done within " & seconds & " s")
@@ -464,10 +458,7 @@ Public Class MiniFBTests
                 worker.Abort() : worker.Join()
             Next
             DirectCast(Field("Watcher_DeviceChangeEvent"), IDisposable).Dispose()
-            Dim handler = Function(name As String, t As Type) [Delegate].CreateDelegate(t, GetType(Tray).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static))
-            RemoveHandler Application.ApplicationExit, DirectCast(handler("OnExiting", GetType(EventHandler)), EventHandler)
-            RemoveHandler SystemEvents.SessionEnding, DirectCast(handler("OnShuttingdown", GetType(SessionEndingEventHandler)), SessionEndingEventHandler)
-            RemoveHandler SystemEvents.SessionEnded, DirectCast(handler("OnShutdown", GetType(SessionEndedEventHandler)), SessionEndedEventHandler)
+            MiniFBFixture.RemoveInitHandlers()
         End Try
     End Sub
 #End Region
@@ -571,11 +562,7 @@ Public Class MiniFBFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         StopMain()
-        ' Init's handlers outlive main; in Mono the end of any later message loop raises ApplicationExit.
-        Dim handler = Function(name As String, t As Type) [Delegate].CreateDelegate(t, GetType(Tray).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static))
-        RemoveHandler Application.ApplicationExit, DirectCast(handler("OnExiting", GetType(EventHandler)), EventHandler)
-        RemoveHandler SystemEvents.SessionEnding, DirectCast(handler("OnShuttingdown", GetType(SessionEndingEventHandler)), SessionEndingEventHandler)
-        RemoveHandler SystemEvents.SessionEnded, DirectCast(handler("OnShutdown", GetType(SessionEndedEventHandler)), SessionEndedEventHandler)
+        RemoveInitHandlers()
         Watching = False
         If Watcher.IsAlive Then Watcher.Join()
         Dim k = Registry.CurrentUser.CreateSubKey(Key)
@@ -589,6 +576,15 @@ Public Class MiniFBFixture
         Environment.CurrentDirectory = SavedDirectory
         If OptionCopy IsNot Nothing Then File.Delete(OptionCopy)
         Directory.Delete(Root, True)
+    End Sub
+
+    ''' <summary>Removes the handlers one Init adds: they outlive main, and in Mono the end of any later
+    ''' message loop raises ApplicationExit.</summary>
+    Public Shared Sub RemoveInitHandlers()
+        Dim handler = Function(name As String, t As Type) [Delegate].CreateDelegate(t, GetType(Tray).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static))
+        RemoveHandler Application.ApplicationExit, DirectCast(handler("OnExiting", GetType(EventHandler)), EventHandler)
+        RemoveHandler SystemEvents.SessionEnding, DirectCast(handler("OnShuttingdown", GetType(SessionEndingEventHandler)), SessionEndingEventHandler)
+        RemoveHandler SystemEvents.SessionEnded, DirectCast(handler("OnShutdown", GetType(SessionEndedEventHandler)), SessionEndedEventHandler)
     End Sub
 
     ''' <summary>Ends main (as Exit does, without its checks) and the auto-print folder watcher.</summary>
@@ -634,7 +630,7 @@ Public Class MiniFBFixture
         End While
     End Sub
 
-    Private Shared Function Catching(body As Action) As Exception
+    Friend Shared Function Catching(body As Action) As Exception
         Try
             body()
         Catch ex As Exception
