@@ -320,7 +320,7 @@ Public Module dll_interface
         Dim k As Integer
         For k = 0 To (len - 1)
             ' Asc gives the character's code in the current ANSI code page.
-            str(k) = Microsoft.VisualBasic.Asc(strP.Substring(k, 1))
+            str(k) = Asc(strP.Substring(k, 1))
         Next
         str(len) = 0
         pP = Marshal.AllocHGlobal(len + 1)
@@ -748,7 +748,7 @@ Public Module dll_interface
         'Alloco un blocco di memoria grande abbastanza da contenere la variabile
         Dim Ptrdata As IntPtr
         Ptrdata = Marshal.AllocHGlobal(len)
-        Dim test(len - 1) As Byte
+        Dim dic_bytes(len - 1) As Byte
         Dim offset As Integer
 
         With param.config.dictionary(n)
@@ -757,47 +757,47 @@ Public Module dll_interface
             For i = 0 To .rows.Length - 1
 
                 ' Each array is copied at its own length, but the offset always moves by the slot
-                ' width. Shorter arrays leave zero padding, since test starts zeroed. Each array
+                ' width. Shorter arrays leave zero padding, since dic_bytes starts zeroed. Each array
                 ' must be no longer than its slot.
-                Buffer.BlockCopy(.rows(i).title, 0, test, offset, .rows(i).title.Length)
+                Buffer.BlockCopy(.rows(i).title, 0, dic_bytes, offset, .rows(i).title.Length)
                 offset += 24
-                Buffer.BlockCopy(.rows(i).text, 0, test, offset, .rows(i).text.Length)
+                Buffer.BlockCopy(.rows(i).text, 0, dic_bytes, offset, .rows(i).text.Length)
                 offset += 96
-                Buffer.BlockCopy(.rows(i).version, 0, test, offset, .rows(i).version.Length)
+                Buffer.BlockCopy(.rows(i).version, 0, dic_bytes, offset, .rows(i).version.Length)
                 offset += 6
-                Buffer.BlockCopy(.rows(i).MachineName, 0, test, offset, .rows(i).MachineName.Length)
+                Buffer.BlockCopy(.rows(i).MachineName, 0, dic_bytes, offset, .rows(i).MachineName.Length)
                 offset += 11
-                Buffer.BlockCopy(.rows(i).number, 0, test, offset, .rows(i).number.Length)
+                Buffer.BlockCopy(.rows(i).number, 0, dic_bytes, offset, .rows(i).number.Length)
                 offset += 6
-                Buffer.BlockCopy(.rows(i).b1, 0, test, offset, .rows(i).b1.Length)
+                Buffer.BlockCopy(.rows(i).b1, 0, dic_bytes, offset, .rows(i).b1.Length)
                 offset += 3
-                Buffer.BlockCopy(.rows(i).b2, 0, test, offset, .rows(i).b2.Length)
+                Buffer.BlockCopy(.rows(i).b2, 0, dic_bytes, offset, .rows(i).b2.Length)
                 offset += 3
-                Buffer.BlockCopy(.rows(i).b3, 0, test, offset, .rows(i).b3.Length)
+                Buffer.BlockCopy(.rows(i).b3, 0, dic_bytes, offset, .rows(i).b3.Length)
                 offset += 3
-                Buffer.BlockCopy(.rows(i).b4, 0, test, offset, .rows(i).b4.Length)
+                Buffer.BlockCopy(.rows(i).b4, 0, dic_bytes, offset, .rows(i).b4.Length)
                 offset += 3
-                test(offset) = .rows(i).be1
+                dic_bytes(offset) = .rows(i).be1
                 offset += 1
-                test(offset) = .rows(i).be2
+                dic_bytes(offset) = .rows(i).be2
                 offset += 1
-                test(offset) = .rows(i).be3
+                dic_bytes(offset) = .rows(i).be3
                 offset += 1
-                test(offset) = .rows(i).be4
+                dic_bytes(offset) = .rows(i).be4
                 offset += 1
-                test(offset) = .rows(i).sp
+                dic_bytes(offset) = .rows(i).sp
                 offset += 1
             Next
         End With
 
-        Marshal.Copy(test, 0, Ptrdata, len)
+        Marshal.Copy(dic_bytes, 0, Ptrdata, len)
 
         ' The driver gets the row count, not the byte length.
         FlashDictionary = WriteDicToDisk(H, Ptrdata, CShort(param.config.dictionary(n).rows.Length))
         Marshal.FreeHGlobal(Ptrdata)
     End Function
 
-    Public Function ReadFPGAInfo(H As Short, ByRef para As dll_interface.all_parameter) As Short
+    Public Function ReadFPGAInfo(H As Short, ByRef para As all_parameter) As Short
         Dim fw_mb, fw_cb, fw_par As IntPtr
         Dim fw_mcb As IntPtr
         Dim dna As IntPtr
@@ -825,10 +825,10 @@ Public Module dll_interface
             ElseIf (res = 1) Then   'FPGA programmed
                 ' Each version is four bytes taken as characters, highest byte first, with a dot
                 ' after the second. Bytes 0..3 holding "4","3","2","1" give "12.34".
-                .fw_mb = Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_mb, 3)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_mb, 2)) & "." & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_mb, 1)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_mb, 0))
-                .fw_cb = Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_cb, 3)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_cb, 2)) & "." & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_cb, 1)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_cb, 0))
+                .fw_mb = Chr(Marshal.ReadByte(fw_mb, 3)) & Chr(Marshal.ReadByte(fw_mb, 2)) & "." & Chr(Marshal.ReadByte(fw_mb, 1)) & Chr(Marshal.ReadByte(fw_mb, 0))
+                .fw_cb = Chr(Marshal.ReadByte(fw_cb, 3)) & Chr(Marshal.ReadByte(fw_cb, 2)) & "." & Chr(Marshal.ReadByte(fw_cb, 1)) & Chr(Marshal.ReadByte(fw_cb, 0))
                 .fw_mcb = Marshal.ReadInt16(fw_mcb) And &HFFFF
-                .fw_par = Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_par, 3)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_par, 2)) & "." & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_par, 1)) & Microsoft.VisualBasic.Chr(Marshal.ReadByte(fw_par, 0))
+                .fw_par = Chr(Marshal.ReadByte(fw_par, 3)) & Chr(Marshal.ReadByte(fw_par, 2)) & "." & Chr(Marshal.ReadByte(fw_par, 1)) & Chr(Marshal.ReadByte(fw_par, 0))
                 .printer_code = Marshal.ReadInt16(printer_code) And &HFFFF
                 .dna = Marshal.ReadInt64(dna)
             End If
@@ -1029,12 +1029,12 @@ Public Module dll_interface
         b2 = Marshal.ReadByte(ptr_data, offset + 1)
         b3 = Marshal.ReadByte(ptr_data, offset + 2)
         b4 = Marshal.ReadByte(ptr_data, offset + 3)
-        Dim tmp_byte As UInt32
-        tmp_byte = b4 * (2 ^ 24)
-        tmp_byte = tmp_byte + (b3 * (2 ^ 16))
-        tmp_byte = tmp_byte + (b2 * (2 ^ 8))
-        tmp_byte = tmp_byte + b1
-        Leggi4ByteUnsigned = tmp_byte
+        Dim tmp_num As UInt32
+        tmp_num = b4 * (2 ^ 24)
+        tmp_num = tmp_num + (b3 * (2 ^ 16))
+        tmp_num = tmp_num + (b2 * (2 ^ 8))
+        tmp_num = tmp_num + b1
+        Leggi4ByteUnsigned = tmp_num
         offset = offset + 4
     End Function
 
@@ -1042,14 +1042,14 @@ Public Module dll_interface
     ''' The result is low + high × 2^32, with the low word stored first.
     ''' </summary>
     Private Function Leggi8ByteUnsigned(ByRef ptr_data As IntPtr, ByRef offset As Integer) As UInt64
-        Dim tmp_byte_low, tmp_byte_hi As UInt32
-        Dim multiply, tmp_byte As UInt64
+        Dim tmp_num_low, tmp_num_hi As UInt32
+        Dim multiply, tmp_num As UInt64
         ' UInt32.MaxValue + 1 widens to Long, so this is 4294967296 rather than an overflow.
         multiply = UInt32.MaxValue + 1
-        tmp_byte_low = Leggi4ByteUnsigned(ptr_data, offset)
-        tmp_byte_hi = Leggi4ByteUnsigned(ptr_data, offset)
-        tmp_byte = tmp_byte_low + (tmp_byte_hi * multiply)
-        Leggi8ByteUnsigned = tmp_byte
+        tmp_num_low = Leggi4ByteUnsigned(ptr_data, offset)
+        tmp_num_hi = Leggi4ByteUnsigned(ptr_data, offset)
+        tmp_num = tmp_num_low + (tmp_num_hi * multiply)
+        Leggi8ByteUnsigned = tmp_num
     End Function
 
     ''' <summary>
@@ -1212,13 +1212,13 @@ Public Module dll_interface
     ''' buffers just receive the outputs.
     ''' </summary>
     Public Sub FW_Responding_Thread()
-        Dim state, cnt_steps, cnt_strips, error_passo As IntPtr
-        state = Marshal.AllocHGlobal(2)
-        cnt_steps = Marshal.AllocHGlobal(8)
-        cnt_strips = Marshal.AllocHGlobal(2)
-        error_passo = Marshal.AllocHGlobal(2)
+        Dim scenario, status, step_strip, step_strip_tot As IntPtr
+        scenario = Marshal.AllocHGlobal(2)
+        status = Marshal.AllocHGlobal(8)
+        step_strip = Marshal.AllocHGlobal(2)
+        step_strip_tot = Marshal.AllocHGlobal(2)
         InitDevice()
-        Dim res As Integer = GetPrinterStatus(0, state, cnt_steps, cnt_strips, error_passo)
+        Dim res As Integer = GetPrinterStatus(0, scenario, status, step_strip, step_strip_tot)
         If Not (IsNothing(res)) Then
             If (res = 1) Then
                 risposto = True
