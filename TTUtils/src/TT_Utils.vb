@@ -305,7 +305,7 @@ Public Module tt_utils
 
 #Region "Internal Coding"
 
-#Region "Application Function"
+#Region "Customer Function"
     ''' <summary>
     ''' intCoding must be filled by FillInternalCoding before any search. The first match wins, and
     ''' str is left unchanged when nothing matches.
@@ -387,7 +387,7 @@ Public Module tt_utils
         Dim errCoding As New List(Of error_code)
         Dim err As New error_code
         Dim row(), col(), src(), dst() As String
-        Dim dum As UInt64 = 0
+        Dim codeSum As UInt64 = 0
         Dim charSeparator() As Char = {ControlChars.Cr, ControlChars.Lf}
 
         sr = My.Computer.FileSystem.OpenTextFileReader(pathEN)
@@ -413,7 +413,7 @@ Public Module tt_utils
         sr.Close()
 
         For i = 0 To row.Length - 1
-            dum = 0
+            codeSum = 0
             col = row(i).Split(vbTab.ToCharArray, StringSplitOptions.RemoveEmptyEntries)
 
             ' err is one structure reused for every row. A new list per row is needed because Add
@@ -427,12 +427,12 @@ Public Module tt_utils
                         ' and "200" give &H210, stored as "210". Names missing from pathEN are
                         ' listed but add nothing, and for a name repeated in pathEN only its first
                         ' value counts. A sum beyond UInt64 throws OverflowException.
-                        dum += Convert.ToUInt64(dst(j), 16)
+                        codeSum += Convert.ToUInt64(dst(j), 16)
                         Exit For
                     End If
                 Next
             Next
-            err.codice = Hex(dum)
+            err.codice = Hex(codeSum)
             errCoding.Add(err)
         Next
 
@@ -2867,25 +2867,25 @@ Public Module tt_utils
         Dim i_cmd As New MySqlCommand
         Dim i_dt As New DataTable
         Dim result As String = ""
-        Dim l As List(Of application_str)
-        Dim m As List(Of ink_str)
-        Dim n As List(Of customer_str)
+        Dim appList As List(Of application_str)
+        Dim inkList As List(Of ink_str)
+        Dim customerList As List(Of customer_str)
 
         ' prendo la tabella applicazione
         i_cmd.CommandText = "SELECT `app_Name`, `app_Code`, `app_Color` FROM `Application` ORDER BY `app_Code`"
         executeSQL(i_cmd, result, i_dt)
 
-        l = New List(Of application_str)
+        appList = New List(Of application_str)
 
         For Each r In i_dt.Rows
             Dim app As New application_str
             app.name = r.Item(0)
             app.code = r.Item(1)
             app.bwc = CInt(r.Item(2))
-            l.Add(app)
+            appList.Add(app)
         Next
 
-        intCoding.application = l.ToArray
+        intCoding.application = appList.ToArray
 
         ' prendo la tabella customer
         i_cmd = New MySqlCommand
@@ -2893,16 +2893,16 @@ Public Module tt_utils
         i_cmd.CommandText = "SELECT `cus_Name`, `cus_Code` FROM `Customer` ORDER BY `cus_Code`"
         executeSQL(i_cmd, result, i_dt)
 
-        n = New List(Of customer_str)
+        customerList = New List(Of customer_str)
 
         For Each r In i_dt.Rows
             Dim cust As New customer_str
             cust.name = r.Item(0)
             cust.code = CInt(r.Item(1))
-            n.Add(cust)
+            customerList.Add(cust)
         Next
 
-        intCoding.customer = n.ToArray
+        intCoding.customer = customerList.ToArray
 
         ' prendo la tabella ink
         i_cmd = New MySqlCommand
@@ -2910,7 +2910,7 @@ Public Module tt_utils
         i_cmd.CommandText = "SELECT `ink_Name`, `ink_Code` FROM `Ink` ORDER BY `ink_Code`"
         executeSQL(i_cmd, result, i_dt)
 
-        m = New List(Of ink_str)
+        inkList = New List(Of ink_str)
 
         For Each r In i_dt.Rows
             Dim ink_new As New ink_str
@@ -2919,10 +2919,10 @@ Public Module tt_utils
             ' code_A 4 and code_B 12.
             ink_new.code_A = CInt(r.Item(1)) \ 100
             ink_new.code_B = CInt(r.Item(1)) Mod 100
-            m.Add(ink_new)
+            inkList.Add(ink_new)
         Next
 
-        intCoding.ink = m.ToArray
+        intCoding.ink = inkList.ToArray
     End Sub
 #End Region
 
@@ -3138,15 +3138,15 @@ Public Module tt_utils
         i_cmd.Parameters.AddWithValue("@warningdrop", rfid.war_drops)
         i_cmd.Parameters.AddWithValue("@type", rfid.head_type)
 
-        Dim tempVal1 As UInt16 = (rfid.head_v_fire And &H100) >> 8
-        Dim tempVal2 As UInt16 = rfid.head_v_fire And &H1F
+        Dim vFireHighBit As UInt16 = (rfid.head_v_fire And &H100) >> 8
+        Dim vFireSteps As UInt16 = rfid.head_v_fire And &H1F
 
-        i_cmd.Parameters.AddWithValue("@vfire", 5 + tempVal2 * 0.2D + tempVal1 * 2)
+        i_cmd.Parameters.AddWithValue("@vfire", 5 + vFireSteps * 0.2D + vFireHighBit * 2)
         i_cmd.Parameters.AddWithValue("@tfire", rfid.head_t_fire)
 
-        Dim tempVal3 As UInt16 = rfid.head_warm And &H1FF
-        Dim tempVal4 As UInt16 = (rfid.head_warm And &H8000) >> 15
-        i_cmd.Parameters.AddWithValue("@pulsewarm", tempVal3 * tempVal4)
+        Dim warmValue As UInt16 = rfid.head_warm And &H1FF
+        Dim warmEnabled As UInt16 = (rfid.head_warm And &H8000) >> 15
+        i_cmd.Parameters.AddWithValue("@pulsewarm", warmValue * warmEnabled)
         i_cmd.Parameters.AddWithValue("@maxfreq", rfid.max_freq)
 
         Dim pk As UInt64 = executeSQL(i_cmd, result)                      'pk del head appena loggato
@@ -3309,7 +3309,7 @@ Public Module tt_utils
         pk_cus = i_dt.Rows(0).Item(0)
         head.customer = pk_cus
 
-        head.position = (rfid.ink And &HC000) >> 14         'maschero il bit di colore del record ink
+        head.position = (rfid.ink And &HC000) >> 14         'estraggo i bit di posizione del record ink
 
         head.fillDate = GetFillDate(rfid.fill_date)
         head.expiryDate = GetFillDate(rfid.fill_end)
@@ -3322,13 +3322,13 @@ Public Module tt_utils
         head.dropWarning = rfid.war_drops
         head.headType = rfid.head_type
 
-        Dim tempVal1 As UInt16 = (rfid.head_v_fire And &H100) >> 8
-        Dim tempVal2 As UInt16 = rfid.head_v_fire And &H1F
-        head.vFire = 5 + tempVal2 * 0.2D + tempVal1 * 2
+        Dim vFireHighBit As UInt16 = (rfid.head_v_fire And &H100) >> 8
+        Dim vFireSteps As UInt16 = rfid.head_v_fire And &H1F
+        head.vFire = 5 + vFireSteps * 0.2D + vFireHighBit * 2
 
-        Dim tempVal3 As UInt16 = rfid.head_warm And &H1FF
-        Dim tempVal4 As UInt16 = (rfid.head_warm And &H8000) >> 15
-        head.pulseWarming = tempVal3 * tempVal4
+        Dim warmValue As UInt16 = rfid.head_warm And &H1FF
+        Dim warmEnabled As UInt16 = (rfid.head_warm And &H8000) >> 15
+        head.pulseWarming = warmValue * warmEnabled
         head.tFire = rfid.head_t_fire
         head.frequencyMax = rfid.max_freq
 
@@ -3504,7 +3504,7 @@ Public Module tt_utils
 #Region "Log Operations"
     ''' <summary>
     ''' dump and conf are optional, and Nothing stores NULL in the matching column. At run time both
-    ''' must be all_parameter values, because they are passed on late-bound.
+    ''' must be all_parameter values, because they are converted to it when passed on.
     ''' </summary>
     Public Function DB_InsertLog(user As String, time As Date, action As String, description As String, ByRef dump As Object, ByRef conf As Object) As UInt64
         Dim pk As UInt64 = 0
