@@ -276,12 +276,12 @@ Public Class MiniFBPrint
     Private Sub BMBPreview(ByVal nome As String)
         ' The upper bound is 2, so the array has three bytes. Only the first two are read.
         Dim HeaderBMP(2) As Byte
-        Dim hide_file As System.IO.FileStream
-        hide_file = System.IO.File.Open(nome, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+        Dim bmp_file As System.IO.FileStream
+        bmp_file = System.IO.File.Open(nome, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
-        hide_file.Read(HeaderBMP, 0, 2)
+        bmp_file.Read(HeaderBMP, 0, 2)
 
-        hide_file.Close()
+        bmp_file.Close()
         ' 0x42 0x4D is the BMP "BM" signature. Any other content shows the no-preview image.
         If ((HeaderBMP(0) = &H42) And (HeaderBMP(1) = &H4D)) Then 'file BMP
             Using fstr As New System.IO.FileStream(nome, System.IO.FileMode.Open, System.IO.FileAccess.Read), decoded As Image = Image.FromStream(fstr)
@@ -303,31 +303,29 @@ Public Class MiniFBPrint
 
     End Sub
     Private Sub ThreadGuiTask()
-        Dim t1, t2 As Integer
-        Dim price As Double
-        Dim yen As Integer
+        Dim totalStrips, sentStrips As Integer
+        Dim sentHeight As Integer
 
         'gestione gui
         While 1 = 1
             'identifica quale stato e fase deve essere applicato per la gestione della gui
             'scenario modulazione
             If MiniFBTray.Printer_on And ((MiniFBTray.scenario = MiniFBTray.ScenarioPrinter.PRN_PRINT) Or (MiniFBTray.scenario = MiniFBTray.ScenarioPrinter.PRN_IDLE Or MiniFBTray.scenario = MiniFBTray.ScenarioPrinter.PRN_IN_AFTER_PRINTING) And MiniFBTray.current_print.DllScenario = dll_interface.ScenarioType.SCENARIO_MODULATION) Then
-                t2 = MiniFBTray.current_print.ImageStrip
-                t1 = MiniFBTray.current_print.TotalImageStrip
-                If t1 <> 0 Then
+                sentStrips = MiniFBTray.current_print.ImageStrip
+                totalStrips = MiniFBTray.current_print.TotalImageStrip
+                If totalStrips <> 0 Then
                     ' Progress is scaled to the 192-pixel preview height. For example, strip 48 of
                     ' 96 gives 96, so the cover is 96 high. A zero total leaves the cover full
                     ' height.
-                    price = (t2 * 192) / t1
-                    yen = CInt(price)
+                    sentHeight = CInt((sentStrips * 192) / totalStrips)
                 Else
-                    yen = 0
+                    sentHeight = 0
                 End If
                 ' The cover's bottom edge stays at 339, which is the bottom of picPreview (147 +
                 ' 192). It shrinks from the top as strips are sent: 339 - (192 - 96) = 243 for the
                 ' example above.
-                LocationLabel(lblCover, New Point(382, 339 - (192 - yen)))
-                SizeLabel(lblCover, New Size(160, 192 - yen))
+                LocationLabel(lblCover, New Point(382, 339 - (192 - sentHeight)))
+                SizeLabel(lblCover, New Size(160, 192 - sentHeight))
 
             End If
             ' The cover is refreshed every 500 ms.

@@ -237,14 +237,14 @@ Public Module MiniFBTray
         AddHandler SystemEvents.SessionEnded, AddressOf OnShutdown
         ' register the handler for ApplicationExit
         AddHandler Application.ApplicationExit, AddressOf OnExiting
-        MiniFB.MiniFBTray.nfiIcona = New System.Windows.Forms.NotifyIcon
+        nfiIcona = New System.Windows.Forms.NotifyIcon
 
         'Associa un Icona
         nfiIcona.Icon = My.Resources.icon
         nfiIcona.Text = _resources.GetString("IconTitle")
 
         'Associa un menu contestuale
-        MiniFB.MiniFBTray.MenuContestuale = New System.Windows.Forms.ContextMenu
+        MenuContestuale = New System.Windows.Forms.ContextMenu
         mnuContPrinter = New MenuItem
         mnuContSep1 = New MenuItem
         mnuContSep2 = New MenuItem
@@ -1083,8 +1083,6 @@ Public Module MiniFBTray
         Else
             Head(2).Drops = CType(Marshal.ReadInt32(p_numDrop3), UInt32)
         End If
-        Dim drop As Double
-        drop = Marshal.ReadInt32(p_numDrop4)
         If Marshal.ReadInt32(p_numDrop4) < 0 Then
             Head(3).Drops = 0
         Else

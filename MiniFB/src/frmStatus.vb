@@ -13,7 +13,7 @@ Public Class frmStatus
     Private Delegate Sub LabelColorDelegate(ByVal LB As Label, ByVal col As Drawing.Color)
     Private Delegate Sub LabelTXTDelegate(ByVal LB As Label, ByVal txt As String)
     Private Delegate Function ComboBoxInksDelegate(ByVal CB As ComboBox) As Integer
-    Private Delegate Sub AppendTextBoxDelegate(ByVal TB As TextBox, ByVal txt As String)
+    Private Delegate Sub TextBoxTXTDelegate(ByVal TB As TextBox, ByVal txt As String)
     Private Delegate Sub ChangeProgressBarDelegate(ByVal PB As ProgressBar, ByVal value As Integer)
     Private Delegate Sub ChangeMaxProgressBarDelegate(ByVal PB As ProgressBar, ByVal value As Integer)
     Private Delegate Sub ChangeColorProgressBarDelegate(ByVal PB As ProgressBar, ByVal value As Drawing.Color)
@@ -117,7 +117,7 @@ Public Class frmStatus
                                 ' TotalPrnStrip would throw here.
                                 ChangeMaxProgressBar(pbBarSendingImg, current_print.TotalPrnStrip)
                                 ChangeProgressBar(pbBarSendingImg, current_print.PrnStrip)
-                            Case 2
+                            Case dll_interface.ScenarioType.SCENARIO_MODULATION
                                 ' Two lines of text: the packet count, then the step count on a
                                 ' new line.
                                 TextLabel(lblInfoPrinter, _resources.GetString("SendPacket") & " " & current_print.ImagePacket & " / " & current_print.TotalImagePacketToSend & vbCrLf & _resources.GetString("NStep") & " " & current_print.ImageStrip & " / " & current_print.TotalImageStrip & "")
@@ -402,9 +402,9 @@ Public Class frmStatus
         End If
     End Function
 
-    Private Sub AppendTextBox(ByVal TB As TextBox, ByVal txt As String)
+    Private Sub TextTextBox(ByVal TB As TextBox, ByVal txt As String)
         If TB.InvokeRequired Then
-            TB.Invoke(New AppendTextBoxDelegate(AddressOf AppendTextBox), New Object() {TB, txt})
+            TB.Invoke(New TextBoxTXTDelegate(AddressOf TextTextBox), New Object() {TB, txt})
         Else
             ' Assigns Text, replacing any existing content.
             TB.Text = txt

@@ -28,7 +28,7 @@ Public Class frmZoomImage
     Private Sub picZoom_MouseWheel(sender As Object, e As MouseEventArgs) Handles picZoom.MouseWheel
         ' Mousewheel in
         Dim temp_img As Drawing.Image
-        _scale += CType(e.Delta, Double) / CType(SystemInformation.MouseWheelScrollDelta, Double) * (1.0 / 10) ' Scale Step
+        _scale += e.Delta / SystemInformation.MouseWheelScrollDelta * (1.0 / 10) ' Scale Step
         temp_img = picZoom.Image
         ' Apply scale
         picZoom.Image = Me.PictureBoxZoom(originalImage, _scale)
