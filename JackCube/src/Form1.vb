@@ -53,15 +53,15 @@ Public Class Form1
 
     Private lad As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
 
-    Private Sub logAction(u As String, a As String, d As String, z As String)
+    Private Sub logAction(username As String, action As String, description As String, zipName As String)
         Dim xmlObj As log_file_str = New log_file_str
         xmlObj.logs = New List(Of log_str)
         Dim log As New log_str
-        log.username = u
+        log.username = username
         log.logDate = Now.TimeOfDay.ToString
-        log.action = a
-        log.description = d
-        log.zipName = z
+        log.action = action
+        log.description = description
+        log.zipName = zipName
         ' The name has no zero padding: Year-Month-Day.xml.
         Dim logName As String = Now.Year.ToString + "-" + Now.Month.ToString + "-" + Now.Day.ToString + ".xml"
         Dim logRoot As String = lad + "\MiniFB\J3\Logs\" + logName
@@ -77,20 +77,20 @@ Public Class Form1
         End If
     End Sub
 
-    Private Function logParam(h, e, p) As String
+    Private Function logParam(dbHead, dbError, param) As String
         ' In a TimeSpan format, \h, \m and \s are literals. For example, 9:05:07 gives
         ' "h09m05s07", and logZip becomes "<printer_number>-h09m05s07".
-        Dim fl = Now.TimeOfDay.ToString("\hhh\mmm\sss")
-        Dim logZip As String = CStr(p.printer.printer_number & "-" & fl)
+        Dim timeTag = Now.TimeOfDay.ToString("\hhh\mmm\sss")
+        Dim logZip As String = CStr(param.printer.printer_number & "-" & timeTag)
         Dim path As String = lad + "\MiniFB\J3\Logs"
         If Directory.Exists(path) = False Then
             Directory.CreateDirectory(path)
         End If
-        LogPrinterInfo(h, e, p, logZip, path)
+        LogPrinterInfo(dbHead, dbError, param, logZip, path)
         Return (logZip)
     End Function
 
-    Public Sub logAP(u As String, a As String, d As String)
+    Public Sub logAP(username As String, action As String, description As String)
         Dim p As all_parameter = New all_parameter
         ' VB bounds are inclusive, so these arrays hold 340 and 500 entries.
         Dim xH(339) As database_cartriage_str
@@ -109,8 +109,7 @@ Public Class Form1
             Exit Sub
         End If
 
-        Dim dummy As Integer
-        t = ReadDatabaseCartriage(dummy, xH, n)
+        t = ReadDatabaseCartriage(0, xH, n)
         If t < 0 Then
             Exit Sub
         End If
@@ -121,7 +120,7 @@ Public Class Form1
 
         Dim infoFileName As String = logParam(xH, xE, p)
 
-        logAction(u, a, d, infoFileName)
+        logAction(username, action, description, infoFileName)
 
     End Sub
 
@@ -355,9 +354,9 @@ Public Class Form1
         If parametersMiniFB.printer.Parversion < &H30323132 Then EraseDatabaseFromDisk(0)
         If parametersMiniFB.printer.Parversion < &H30323135 Then EraseErrorDatabaseFromDisk(0)
 
-        ' Logo and dictionary are flashed for every package type except updateType 1.
+        ' Logo and dictionary are flashed for every package type except MB_PAR.
         ' ManageUpdateLabel also ignores the MCB version for that type.
-        If Not UpdateInfo.updateType = 1 Then
+        If Not UpdateInfo.updateType = UPDATETYPE_TT.MB_PAR Then
             FlashLogo(0, parameters)
             FlashDictionary(0, dizionario_numero, parameters)
         End If
@@ -368,18 +367,18 @@ Public Class Form1
     End Sub
 
     Private Sub FW_Responding_Thread()
-        Dim h As IntPtr
-        Dim m As IntPtr
-        Dim f As IntPtr
-        Dim s As IntPtr
+        Dim scenario As IntPtr
+        Dim status As IntPtr
+        Dim stepStrip As IntPtr
+        Dim stepStripTot As IntPtr
 
-        h = Marshal.AllocHGlobal(2)
-        m = Marshal.AllocHGlobal(8)
-        f = Marshal.AllocHGlobal(2)
-        s = Marshal.AllocHGlobal(2)
+        scenario = Marshal.AllocHGlobal(2)
+        status = Marshal.AllocHGlobal(8)
+        stepStrip = Marshal.AllocHGlobal(2)
+        stepStripTot = Marshal.AllocHGlobal(2)
 
-        Dim Resp As Integer = GetPrinterStatus(0, h, m, f, s)
-        Marshal.FreeHGlobal(h) : Marshal.FreeHGlobal(m) : Marshal.FreeHGlobal(f) : Marshal.FreeHGlobal(s)
+        Dim Resp As Integer = GetPrinterStatus(0, scenario, status, stepStrip, stepStripTot)
+        Marshal.FreeHGlobal(scenario) : Marshal.FreeHGlobal(status) : Marshal.FreeHGlobal(stepStrip) : Marshal.FreeHGlobal(stepStripTot)
         If IsNothing(Resp) = False Then
             ' risposto becomes True only when GetPrinterStatus returns 1. Any other result leaves
             ' ChkFwResponding to time out.
@@ -449,7 +448,7 @@ Public Class Form1
     End Sub
 
     Public Sub SaveImportantParameter()
-        Dim otemp As UShort
+        Dim serviceTime As UShort
 
         parameters.printer.status_printer = parametersMiniFB.printer.status_printer
         parameters.printer.printer_number = parametersMiniFB.printer.printer_number
@@ -465,9 +464,9 @@ Public Class Form1
         For k = 0 To 3
             ' Each head entry is taken whole from the board, but Service_time keeps the package
             ' value.
-            otemp = parameters.head(k).Service_time
+            serviceTime = parameters.head(k).Service_time
             parameters.head(k) = parametersMiniFB.head(k)
-            parameters.head(k).Service_time = otemp
+            parameters.head(k).Service_time = serviceTime
             parameters.drops(k) = parametersMiniFB.drops(k)
         Next
 
@@ -585,7 +584,7 @@ Public Class Form1
             lblMBfwNew.BackColor = Color.White
         End If
 
-        If UpdateInfo.updateType = 1 Then
+        If UpdateInfo.updateType = UPDATETYPE_TT.MB_PAR Then
             lblMCBfwNew.BackColor = Color.White
         ElseIf Val(lblMCBfwNew.Text) > Val(lblMCBfw.Text) Then
             lblMCBfwNew.BackColor = Color.Red
@@ -725,8 +724,7 @@ Public Class Form1
         If dll_interface.GetParameterFromFB(0, parametersMiniFB) < 0 Then Exit Sub
         If dll_interface.ReadFPGAInfo(0, parametersMiniFB) < 0 Then Exit Sub
 
-        Dim dummy As Integer
-        If dll_interface.ReadDatabaseCartriage(dummy, xH, n) < 0 Then Exit Sub
+        If dll_interface.ReadDatabaseCartriage(0, xH, n) < 0 Then Exit Sub
         If dll_interface.ReadDatabaseError(0, xE, n) < 0 Then Exit Sub
 
         pnlMain.Enabled = False
@@ -738,8 +736,7 @@ Public Class Form1
         Dim imageBytes As Byte() = Convert.FromBase64String(base64String)
         ' The image reads from its stream for as long as it lives, so the stream is not disposed.
         Dim imageStream As MemoryStream = New MemoryStream(imageBytes, 0, imageBytes.Length)
-        Base64ToImage = Image.FromStream(imageStream)
-        Return Base64ToImage
+        Return Image.FromStream(imageStream)
     End Function
 
     Private Function SelectFPGA_type() As Boolean
