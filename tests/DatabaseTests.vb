@@ -1,5 +1,5 @@
 ''' <summary>
-''' TT_Utils' database jobs (JOBS.md, TT_Utils 5-8) and the rules they rest on, on the MariaDB that
+''' TT_Utils' database jobs and the rules they rest on, on the MariaDB that
 ''' TT_DB_CONNSTRING names (README). Each test starts on empty tables and inserts its own rows.
 ''' </summary>
 Public Class DatabaseTests

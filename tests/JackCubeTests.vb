@@ -5,7 +5,7 @@ Imports System.Threading
 Imports Jack_Cube
 
 ''' <summary>
-''' Jack Cube's jobs (JOBS.md, J3 1-7) through its own forms and handlers, joined as Form1 joins
+''' Jack Cube's jobs through its own forms and handlers, joined as Form1 joins
 ''' them, against the printer and WMI stand-ins. The printer (MINIFB_STATE_DIR), the USB devices
 ''' (MINIFB_USB_DEVICES), the Desktop and LocalApplicationData (XDG_DATA_HOME) are temporary folders.
 ''' Each test runs its forms on a UI thread of its own, where Jack Cube's default instances live,

@@ -10,7 +10,7 @@ Imports Tray = MiniFB.MiniFBTray
 Imports Sc = MiniFB.MiniFBTray.ScenarioPrinter
 
 ''' <summary>
-''' MiniFB's jobs (JOBS.md, MiniFB 1-7) through its module and forms as main joins them, then the rules
+''' MiniFB's jobs through its module and forms as main joins them, then the rules
 ''' they rest on, against the printer and WMI stand-ins. MiniFBTray is global, so the fixture runs
 ''' main once and the tests run in declared order: the jobs, exit (ends main), the rules (no poller).
 ''' </summary>
@@ -68,7 +68,7 @@ Public Class MiniFBTests
 
 #Region "Jobs"
     <Fact>
-    Public Sub Job1_StartShowsIconAndMenuReadsSettingsAndPollsThePrinter()
+    Public Sub StartShowsIconAndMenuReadsSettingsAndPollsThePrinter()
         Assert.Null(F.MainError)
         F.Ui(Sub()
                  Dim splash = MiniFB.My.MyProject.Forms.SplashScreen1
@@ -85,7 +85,7 @@ Public Class MiniFBTests
     End Sub
 
     <Fact>
-    Public Sub Job2_DoubleClickShowsTheStatusPanelAndHidesIt()
+    Public Sub DoubleClickShowsTheStatusPanelAndHidesIt()
         F.Ui(Sub()
                  Dim doubleClick = Sub() Run(GetType(Tray), "nfiIcona_MouseClick", Nothing, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
                  doubleClick()
@@ -107,7 +107,7 @@ Public Class MiniFBTests
     End Sub
 
     <Fact>
-    Public Sub Job3_PrintFormPrintsAFileABitmapAndAListInOrderWithStop()
+    Public Sub PrintFormPrintsAFileABitmapAndAListInOrderWithStop()
         Dim bmp = File.ReadAllBytes("Oriz_test.prn") ' a 64 x 32 1-bit BMP
         Dim one = F.PutFile("one.prn", bmp), tiny = F.PutFile("tiny.prn", {1, 2, 3, 4, 5}), pic = F.PutFile("pic.bmp", bmp)
         Dim list = {"a", "b", "c"}.Select(Function(n) F.PutFile(n & ".prn", Enumerable.Repeat(CByte(&H55), 300).ToArray())).ToArray()
@@ -158,7 +158,7 @@ Public Class MiniFBTests
     End Sub
 
     <Fact>
-    Public Sub Job4_AutoPrintPrintsEachNewFileOnceAndTheCommandLineFile()
+    Public Sub AutoPrintPrintsEachNewFileOnceAndTheCommandLineFile()
         ' main's first argument, kept in the registry, was copied into the folder once the printer's
         ' first status was read, and printed, while the fixture started.
         Assert.Equal("", Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\MiniFB_ctrl", "CommandLineArgs", Nothing))
@@ -180,7 +180,7 @@ Public Class MiniFBTests
     End Sub
 
     <Fact>
-    Public Sub Job5_OptionsRunTheHeadJobsAndTestPrintsAndSendTheCorrections()
+    Public Sub OptionsRunTheHeadJobsAndTestPrintsAndSendTheCorrections()
         Dim n0 = F.Prints()
         Dim scenarios = Watch(Function() Tray.scenario.ToString())
         Dim files = Watch(Function() Tray.strPrintFile)
@@ -210,7 +210,7 @@ Public Class MiniFBTests
     End Sub
 
     <Fact>
-    Public Sub Job6_AdvancedModeNeedsTheOptionFilePassword()
+    Public Sub AdvancedModeNeedsTheOptionFilePassword()
         F.Ui(Sub()
                  Tray.advanced_mode = False : Tray.mnuContAdvanced.Checked = False
                  Dim login = Sub(password As String)
@@ -230,7 +230,7 @@ Public Class MiniFBTests
     End Sub
 
     <Fact>
-    Public Sub Job7_ExitEndsMainAndKeepsTheAutoPrintFolder()
+    Public Sub ExitEndsMainAndKeepsTheAutoPrintFolder()
         Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\MiniFB_ctrl", "ActiveDir", "")
         F.Ui(Sub()
                  Menu(Tray.mnuContEsc)

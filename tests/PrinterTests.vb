@@ -1,5 +1,5 @@
 ''' <summary>
-''' dll_interface's printer jobs (JOBS.md, dll_interface 1-4 and 6) and the rules of the parameter
+''' dll_interface's printer jobs and the rules of the parameter
 ''' block, through the printer stand-in (stubs/cypress_dll). Each test gets a printer of its own: a
 ''' fresh state folder that MINIFB_STATE_DIR names, removed afterwards.
 ''' </summary>

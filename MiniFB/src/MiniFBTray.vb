@@ -639,12 +639,12 @@ Public Module MiniFBTray
         auto_print = False
         watchfolder.Dispose()
     End Sub
+    Private ReadOnly autoPrintLock As New Object
     ''' <summary>
     ''' Runs on the watcher's thread and blocks it for the whole job. It waits for the printer to be
     ''' free, for the file to be unlocked, for the DLL worker to take the command, and for the print
     ''' to finish.
     ''' </summary>
-    Private ReadOnly autoPrintLock As New Object
     Private Sub logchange(ByVal source As Object, ByVal e As FileSystemEventArgs)
         ' The watcher may raise the events of one copy on several threads at once: one at a time,
         ' the checks below filter the repeats.
