@@ -87,7 +87,7 @@ Public Class MiniFBTests
     <Fact>
     Public Sub DoubleClickShowsTheStatusPanelAndHidesIt()
         F.Ui(Sub()
-                 Dim doubleClick = Sub() Run(GetType(Tray), "nfiIcona_MouseClick", Nothing, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+                 Dim doubleClick = Sub() Run(GetType(Tray), "nfiIcona_MouseDoubleClick", Nothing, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
                  doubleClick()
                  Dim s = DirectCast(Field("GUIStatus"), frmStatus)
                  Try

@@ -48,7 +48,7 @@ Public Class MiniFBOptions
         End If
     End Sub
 
-    Private Sub MIniFBOptions_Disposed(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub MiniFBOptions_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' This pushes the current correction values to the printer before the form closes.
         SetParameter()
         GUIOption_open = False

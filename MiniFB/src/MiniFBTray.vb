@@ -755,7 +755,7 @@ Public Module MiniFBTray
     ''' right edge at the right of the primary screen and its top at the screen height, just below
     ''' the visible area.
     ''' </summary>
-    Private Sub nfiIcona_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles nfiIcona.MouseDoubleClick
+    Private Sub nfiIcona_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles nfiIcona.MouseDoubleClick
         If FrmStatusActive Then
             ' CloseFormSub stops the panel's worker before closing it, as a click on the panel does.
             CType(GUIStatus, frmStatus).CloseFormSub()
