@@ -1209,7 +1209,7 @@ Public Module dll_interface
     End Function
     ''' <summary>
     ''' Opens the device and asks for status on handle 0. Only a result of 1 sets risposto; the
-    ''' buffers just receive the outputs.
+    ''' buffers just receive the outputs and are freed after the call, as in Jack Cube's copy.
     ''' </summary>
     Public Sub FW_Responding_Thread()
         Dim scenario, status, step_strip, step_strip_tot As IntPtr
@@ -1219,6 +1219,7 @@ Public Module dll_interface
         step_strip_tot = Marshal.AllocHGlobal(2)
         InitDevice()
         Dim res As Integer = GetPrinterStatus(0, scenario, status, step_strip, step_strip_tot)
+        Marshal.FreeHGlobal(scenario) : Marshal.FreeHGlobal(status) : Marshal.FreeHGlobal(step_strip) : Marshal.FreeHGlobal(step_strip_tot)
         If Not (IsNothing(res)) Then
             If (res = 1) Then
                 risposto = True
