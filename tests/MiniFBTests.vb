@@ -371,7 +371,7 @@ Public Class MiniFBTests
         OwnThread(Sub()
                       Using z As New frmZoomImage With {.originalImage = New Bitmap(64, 32)}
                           z.Show()
-                          Dim wheel = Sub() Run(z, "picZoom_MouseWheel", z.picZoom, New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
+                          Dim wheel = Sub() Run(z, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
                           wheel()
                           Dim first = z.picZoom.Image
                           wheel()

@@ -25,7 +25,7 @@ Public Class frmZoomImage
         Me.Hide()
     End Sub
 
-    Private Sub picZoom_MouseWheel(sender As Object, e As MouseEventArgs) Handles picZoom.MouseWheel
+    Private Sub picZoom_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
         ' Mousewheel in
         Dim temp_img As Drawing.Image
         _scale += e.Delta / SystemInformation.MouseWheelScrollDelta * (1.0 / 10) ' Scale Step
