@@ -260,9 +260,7 @@ Public Class MiniFBTests
     Private Function Allowed(Optional refusal As String = Nothing) As Boolean
         Dim result As Boolean
         F.Messages.Clear()
-        Dim t As New Thread(Sub() result = Tray.CheckAllowedPrint()) With {.IsBackground = True}
-        t.Start()
-        Assert.True(t.Join(TimeSpan.FromSeconds(30)), "CheckAllowedPrint did not return")
+        OwnThread(Sub() result = Tray.CheckAllowedPrint(), 30)
         Assert.Equal(If(refusal Is Nothing, New String() {}, {refusal}), F.Messages.ToArray())
         Return result
     End Function
@@ -337,7 +335,7 @@ Public Class MiniFBTests
 #End Region
 
 #Region "Forms"
-    ''' <summary>Runs body on an STA thread of its own, as Allowed does; fails instead of hanging.</summary>
+    ''' <summary>Runs body on an STA thread of its own; fails instead of hanging.</summary>
     Private Shared Sub OwnThread(body As Action, Optional seconds As Integer = 60)
         Dim failure As Exception = Nothing
         Dim t As New Thread(Sub() failure = MiniFBFixture.Catching(body)) With {.IsBackground = True}
